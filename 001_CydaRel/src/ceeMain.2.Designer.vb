@@ -1,0 +1,4 @@
+Partial Class ceeMain
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,8 @@
+Option Strict Off
+Option Explicit On
+Imports Utilities
+Imports ralroNor
+
+Partial Public Class ceeMain
+	Inherits System.Windows.Forms.Form
+End Class
