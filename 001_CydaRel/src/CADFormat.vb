@@ -31,10 +31,10 @@ Public Class CADFormat
   'header variables
   '-------------------------------------------------------------------------------------------------
   '-------------------------------------------------------------------------------------------------
-  Protected inFDetails As SytavelStructures.FileDetails
-  Protected inGDetails As SytavelStructures.GridDetails
-  Protected inSDetails As SytavelStructures.SpheroidDetails
-  Protected inOSettings As SytavelStructures.OutputSettings
+  Protected inFDetails As CeeStructures.FileDetails
+  Protected inGDetails As CeeStructures.GridDetails
+  Protected inSDetails As CeeStructures.SpheroidDetails
+  Protected inOSettings As CeeStructures.OutputSettings
   Protected inputHeaderLines As Integer
   Protected outputHeaderLines As Integer
 
@@ -86,7 +86,7 @@ Public Class CADFormat
   '************************************************
   '*                   METHODS                    *
   '************************************************
-  Public Sub New(ByVal inputfilepath As String, ByVal inputfilename As String, ByVal outputfiledir As String, ByVal filedetails As SytavelStructures.FileDetails, ByVal griddetails As SytavelStructures.GridDetails, ByVal spheroiddetails As SytavelStructures.SpheroidDetails, ByVal outputsettings As SytavelStructures.OutputSettings)
+  Public Sub New(ByVal inputfilepath As String, ByVal inputfilename As String, ByVal outputfiledir As String, ByVal filedetails As CeeStructures.FileDetails, ByVal griddetails As CeeStructures.GridDetails, ByVal spheroiddetails As CeeStructures.SpheroidDetails, ByVal outputsettings As CeeStructures.OutputSettings)
     Try
 
       'assign variables

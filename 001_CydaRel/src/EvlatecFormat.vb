@@ -1,7 +1,7 @@
 #Region "Namespace Declarations"
 
 Imports System.IO
-Imports CydaRel.SytavelStructures
+Imports CydaRel.CeeStructures
 
 #End Region
 

@@ -1,4 +1,4 @@
-Imports CeeStructures
+Imports CydaRel.CeeStructures
 Imports System
 Imports System.Collections
 Imports System.IO

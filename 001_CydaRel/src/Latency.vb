@@ -31,7 +31,7 @@ Public Class Latency
     ''' <summary>
     ''' Reads the file at filepath into the line list straight away.
     ''' </summary>
-    Public Sub New(ByVal latency As Integer, ByVal filepath As String, ByVal fileinfo As SytavelStructures.FileDetails)
+    Public Sub New(ByVal latency As Integer, ByVal filepath As String, ByVal fileinfo As CeeStructures.FileDetails)
         dLatency = latency
         sFilePath = filepath
 
@@ -48,7 +48,7 @@ Public Class Latency
     ''' <summary>
     ''' Works on a copy of the given list, so the shift does not change the caller's list.
     ''' </summary>
-    Public Sub New(ByVal latency As Integer, ByVal filelist As ArrayList, ByVal fileinfo As SytavelStructures.FileDetails)
+    Public Sub New(ByVal latency As Integer, ByVal filelist As ArrayList, ByVal fileinfo As CeeStructures.FileDetails)
         dLatency = latency
 
         'convert from existing filelist
@@ -145,11 +145,11 @@ Public Class Latency
 
     Private Sub InsertEvents()
 
-        Dim Events As SytavelStructures.Events
+        Dim Events As CeeStructures.Events
 
         Try
             For n As Long = 0 To alEvents.Count - 1 Step 1
-                Events = CType(alEvents.Item(n), SytavelStructures.Events)
+                Events = CType(alEvents.Item(n), CeeStructures.Events)
                 ' Events within the first shift lines after the header are dropped. The rest move
                 ' up by the shift.
                 If Events.eventindex > iNoOfHeaderLines + iLatencyShift Then alFile.Insert(Events.eventindex - iLatencyShift, Events.eventline)
@@ -163,13 +163,13 @@ Public Class Latency
 
     Private Sub RemoveEvents()
 
-        Dim Events As SytavelStructures.Events
+        Dim Events As CeeStructures.Events
 
         Try
             ' Runs in descending order so each removal leaves the stored indices of earlier events
             ' valid.
             For n As Long = alEvents.Count - 1 To 0 Step -1
-                Events = CType(alEvents.Item(n), SytavelStructures.Events)
+                Events = CType(alEvents.Item(n), CeeStructures.Events)
                 alFile.RemoveAt(Events.eventindex)
             Next
 
@@ -196,7 +196,7 @@ Public Class Latency
 
     Private Sub ExtractSingleDepths()
 
-        Dim sTokens As New ArrayList, depth As New SytavelStructures.Depths, eventdetail As SytavelStructures.Events, lineheader As String
+        Dim sTokens As New ArrayList, depth As New CeeStructures.Depths, eventdetail As CeeStructures.Events, lineheader As String
 
         Try
             For n As Integer = iNoOfHeaderLines To alFile.Count - 1 Step 1
@@ -237,7 +237,7 @@ Public Class Latency
 
     Private Sub ExtractDualDepths()
 
-        Dim sTokens As ArrayList = New ArrayList, depth As SytavelStructures.Depths, eventdetail As SytavelStructures.Events, lineheader As String
+        Dim sTokens As ArrayList = New ArrayList, depth As CeeStructures.Depths, eventdetail As CeeStructures.Events, lineheader As String
 
         Try
             For n As Integer = iNoOfHeaderLines To alFile.Count - 1 Step 1
@@ -279,7 +279,7 @@ Public Class Latency
     Public Sub PerformShift()
 
         Dim lineheader As String
-        Dim depth As SytavelStructures.Depths, bEndOfData As Boolean = True
+        Dim depth As CeeStructures.Depths, bEndOfData As Boolean = True
         ' 1E9 / (125 * 48000) is about 166.67. A latency of 1350 gives 1350 / 166.67 = 8.1, which
         ' CInt rounds to a shift of 8 lines.
         Dim maxdepdistance As Double = 1E9 / (125 * 48000), iStopLine As Integer
@@ -306,7 +306,7 @@ Public Class Latency
                 Else
                     ' alDepths holds one entry per POS or DPT line in file order, so line n takes
                     ' the depth from shift lines further down.
-                    depth = CType(alDepths.Item(n - iNoOfHeaderLines + iLatencyShift), SytavelStructures.Depths)
+                    depth = CType(alDepths.Item(n - iNoOfHeaderLines + iLatencyShift), CeeStructures.Depths)
 
                     If sEchosounders = "(HF + LF)" Then
                         formatter = New Regex("\bDPT\s*(?<Value1>\S+.\S+)\s*(?<Value2>\S+.\S+.\S+)\b")

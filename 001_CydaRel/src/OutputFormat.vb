@@ -17,9 +17,9 @@ Public MustInherit Class OutputFormat
     Protected formattedOutput As ArrayList
     Protected inputFileName As String
     Protected inputFilePath As String
-    Protected inFDetails As SytavelStructures.FileDetails
-    Protected inGDetails As SytavelStructures.GridDetails
-    Protected inSDetails As SytavelStructures.SpheroidDetails
+    Protected inFDetails As CeeStructures.FileDetails
+    Protected inGDetails As CeeStructures.GridDetails
+    Protected inSDetails As CeeStructures.SpheroidDetails
     ''' <summary>
     ''' Number of header lines in the input file, as distinct from outputHeaderLines, which each
     ''' derived class must set.

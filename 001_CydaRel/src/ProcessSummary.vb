@@ -11,10 +11,10 @@ Public Class ProcessSummary
     Dim errorCnt As Integer = 0
     Dim originalCnt As Integer = 0
 
-    Dim inOS As SytavelStructures.OutputSettings
-    Dim inFD As SytavelStructures.FileDetails
-    Dim inGD As SytavelStructures.GridDetails
-    Dim inSD As SytavelStructures.SpheroidDetails
+    Dim inOS As CeeStructures.OutputSettings
+    Dim inFD As CeeStructures.FileDetails
+    Dim inGD As CeeStructures.GridDetails
+    Dim inSD As CeeStructures.SpheroidDetails
 
     Dim summary As New ArrayList
     Dim analysiserrors As New ArrayList
@@ -44,7 +44,7 @@ Public Class ProcessSummary
         initializeSummary()
     End Sub
 
-    Public Sub New(ByVal originals As ArrayList, ByVal fd As SytavelStructures.FileDetails, ByVal gd As SytavelStructures.GridDetails, ByVal sd As SytavelStructures.SpheroidDetails, ByVal os As SytavelStructures.OutputSettings)
+    Public Sub New(ByVal originals As ArrayList, ByVal fd As CeeStructures.FileDetails, ByVal gd As CeeStructures.GridDetails, ByVal sd As CeeStructures.SpheroidDetails, ByVal os As CeeStructures.OutputSettings)
         summaryFilePath = Application.StartupPath & summaryFileName
         If Environment.OSVersion.Version.Major >= 6 Then
             ' Set the temporary path
@@ -146,7 +146,7 @@ Public Class ProcessSummary
                 summary.Add("(Note: CYDAREL was able to remove these errors and continue processing.)")
                 summary.Add("")
                 For ct As Long = 0 To alFileErrors.Count - 1
-                    Dim fe As SytavelStructures.FileErrors = CType(alFileErrors.Item(ct), SytavelStructures.FileErrors)
+                    Dim fe As CeeStructures.FileErrors = CType(alFileErrors.Item(ct), CeeStructures.FileErrors)
                     summary.Add("Filename : " & fe.filename)
                     For cnt As Long = 0 To fe.errors.Count - 1
                         summary.Add(fe.errors.Item(cnt))
@@ -202,7 +202,7 @@ Public Class ProcessSummary
 
     Public Sub addErrorSummary(ByVal filename As String, ByVal errors As ArrayList)
         Try
-            Dim fe As New SytavelStructures.FileErrors
+            Dim fe As New CeeStructures.FileErrors
             fe.filename = filename
             ' Copies the list so the caller can clear or reuse its own.
             fe.errors = New ArrayList(errors)

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.IO.Ports
 Imports ralroNor
 
-Partial Public Class sytavelMain
+Partial Public Class ceeMain
     Inherits System.Windows.Forms.Form
 
 #Region " Windows Form Designer generated code "
@@ -11,13 +11,13 @@ Partial Public Class sytavelMain
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(sytavelMain))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ceeMain))
         Me.gbTabPanel = New System.Windows.Forms.GroupBox
         Me.lblNote = New System.Windows.Forms.Label
         Me.lblMask = New System.Windows.Forms.Label
         Me.tcMain = New System.Windows.Forms.TabControl
         Me.tpInit = New System.Windows.Forms.TabPage
-        Me.RadioButtonSytavelScpoe = New System.Windows.Forms.RadioButton
+        Me.RadioButtonCeeScpoe = New System.Windows.Forms.RadioButton
         Me.RadioButtonEvlatec = New System.Windows.Forms.RadioButton
         Me.lblDebug = New System.Windows.Forms.Label
         Me.linkWebsite = New System.Windows.Forms.LinkLabel
@@ -230,7 +230,7 @@ Partial Public Class sytavelMain
         'tpInit
         '
         Me.tpInit.BackColor = System.Drawing.SystemColors.Control
-        Me.tpInit.Controls.Add(Me.RadioButtonSytavelScpoe)
+        Me.tpInit.Controls.Add(Me.RadioButtonCeeScpoe)
         Me.tpInit.Controls.Add(Me.RadioButtonEvlatec)
         Me.tpInit.Controls.Add(Me.lblDebug)
         Me.tpInit.Controls.Add(Me.linkWebsite)
@@ -243,16 +243,16 @@ Partial Public Class sytavelMain
         Me.tpInit.Tag = "0"
         Me.tpInit.Text = "Init"
         '
-        'RadioButtonSytavelScpoe
+        'RadioButtonCeeScpoe
         '
-        Me.RadioButtonSytavelScpoe.AutoSize = True
-        Me.RadioButtonSytavelScpoe.Location = New System.Drawing.Point(133, 287)
-        Me.RadioButtonSytavelScpoe.Name = "RadioButtonSytavelScpoe"
-        Me.RadioButtonSytavelScpoe.Size = New System.Drawing.Size(147, 17)
-        Me.RadioButtonSytavelScpoe.TabIndex = 2
-        Me.RadioButtonSytavelScpoe.TabStop = True
-        Me.RadioButtonSytavelScpoe.Text = "MIRAZO / SYTAVEL ECHO"
-        Me.RadioButtonSytavelScpoe.UseVisualStyleBackColor = True
+        Me.RadioButtonCeeScpoe.AutoSize = True
+        Me.RadioButtonCeeScpoe.Location = New System.Drawing.Point(133, 287)
+        Me.RadioButtonCeeScpoe.Name = "RadioButtonCeeScpoe"
+        Me.RadioButtonCeeScpoe.Size = New System.Drawing.Size(147, 17)
+        Me.RadioButtonCeeScpoe.TabIndex = 2
+        Me.RadioButtonCeeScpoe.TabStop = True
+        Me.RadioButtonCeeScpoe.Text = "MIRAZO / SYTAVEL ECHO"
+        Me.RadioButtonCeeScpoe.UseVisualStyleBackColor = True
         '
         'RadioButtonEvlatec
         '
@@ -1644,7 +1644,7 @@ Partial Public Class sytavelMain
         Me.sePortCtrl.ReadBufferSize = 16000
         Me.sePortCtrl.WriteBufferSize = 8192
         '
-        'sytavelMain
+        'ceeMain
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackColor = System.Drawing.SystemColors.Control
@@ -1655,7 +1655,7 @@ Partial Public Class sytavelMain
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
         Me.MaximizeBox = False
-        Me.Name = "sytavelMain"
+        Me.Name = "ceeMain"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "SYTAVEL BridaRel- CYDAREL"
         Me.gbTabPanel.ResumeLayout(False)
