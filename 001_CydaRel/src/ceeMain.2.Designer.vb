@@ -1,4 +1,0 @@
-Partial Class ceeMain
-    Inherits System.Windows.Forms.Form
-
-End Class
