@@ -205,8 +205,9 @@ Public Class EvlatecFormat
                         formattedOutput.Add(lastPosLine)
                     End If
 
-                    ' add the current line to the block being used to store the event candidate
-                    block.Add(lastPosLine)
+                    ' add the current line to the block being used to store the event candidate;
+                    ' TIDE lines take no step between fixes, so they stay out of it
+                    If Not lastPosLine.StartsWith("T") Then block.Add(lastPosLine)
                 End If
             Next
 
@@ -790,7 +791,7 @@ Public Class EvlatecFormat
             ' and CalculateGrid, not copied from the input tokens.
             currfix = currfix & convertDate(tempArray(3), False) & " "
             If CStr(tempArray(2)).Contains(".") Then
-                currfix &= tempArray(2)
+                currfix &= tempArray(2) & " "
             Else
                 ' A time without a fraction gets ".00" appended, so "12:30:05" becomes
                 ' "12:30:05.00".

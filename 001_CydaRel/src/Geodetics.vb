@@ -473,6 +473,9 @@ Public Class Geodetics
             Me.iLonDegs = IIf(Me.iLonDegs < 0, -1 * Me.iLonDegs, Me.iLonDegs)
             Me.iLonMins = IIf(Me.iLonMins < 0, -1 * Me.iLonMins, Me.iLonMins)
             Me.dLonSecs = IIf(Me.dLonSecs < 0, -1 * Me.dLonSecs, Me.dLonSecs)
+            ' Rounding can reach 60 seconds, which carries into the minutes and degrees.
+            If Me.dLonSecs >= 60 Then Me.dLonSecs -= 60 : Me.iLonMins += 1
+            If Me.iLonMins >= 60 Then Me.iLonMins -= 60 : Me.iLonDegs += 1
 
         Catch ex As Exception
             MsgBox("Error converting radians to longitude.", MsgBoxStyle.Exclamation)
@@ -500,6 +503,9 @@ Public Class Geodetics
             Me.iLatDegs = IIf(Me.iLatDegs < 0, -1 * Me.iLatDegs, Me.iLatDegs)
             Me.iLatMins = IIf(Me.iLatMins < 0, -1 * Me.iLatMins, Me.iLatMins)
             Me.dLatSecs = IIf(Me.dLatSecs < 0, -1 * Me.dLatSecs, Me.dLatSecs)
+            ' Rounding can reach 60 seconds, which carries into the minutes and degrees.
+            If Me.dLatSecs >= 60 Then Me.dLatSecs -= 60 : Me.iLatMins += 1
+            If Me.iLatMins >= 60 Then Me.iLatMins -= 60 : Me.iLatDegs += 1
 
         Catch ex As Exception
             MsgBox("Error converting radians to latitude.", MsgBoxStyle.Exclamation)

@@ -36,7 +36,7 @@ Public Class Interpolate
 
         inFilePath = filepath
         ' Any value other than exactly "Evlatec" is processed as Hypack.
-        formatType = formattype
+        Me.formatType = formattype
 
     End Sub
 
@@ -48,7 +48,7 @@ Public Class Interpolate
         'THIS CONSTRUCTOR IS ONLY USED FOR TESTING!!!
         blockValues = values
         inFilePath = ""
-        formatType = formattype
+        Me.formatType = formattype
 
     End Sub
 
@@ -57,7 +57,7 @@ Public Class Interpolate
         'formattype is either Hypack or Evlatec.
 
         inFilePath = filepath
-        formatType = formattype
+        Me.formatType = formattype
         inFDetails = filedetails
     End Sub
 
@@ -130,7 +130,7 @@ Public Class Interpolate
                         If inRecord.StartsWith(";") Then
                             'change the header file name
                             If inHeader Then
-                                inRecord = inRecord.Replace(".cpr", evlatecIntExt)
+                                inRecord = inRecord.Replace(feCPR, feCPI)
                                 inHeader = False
                             End If
                             output.Add(inRecord)
@@ -316,9 +316,13 @@ Public Class Interpolate
 
         Try
 
-            'get the east and north intervals.
-            eastinterval = getIncrement(eastdiff, blockValues.Count + 1)
-            northinterval = getIncrement(northdiff, blockValues.Count + 1)
+            'get the east and north intervals; only depth records take a step.
+            Dim noOfDepths As Integer = 0
+            For Each value As Object In blockValues
+                If TypeOf value Is commonFix Then noOfDepths += 1
+            Next
+            eastinterval = getIncrement(eastdiff, noOfDepths + 1)
+            northinterval = getIncrement(northdiff, noOfDepths + 1)
 
             newEast = origEast
             newNorth = origNorth
@@ -540,8 +544,8 @@ Public Class Interpolate
 
         Try
 
-            ' noOfIntervals is never below 1 because processBlock passes the buffered count plus
-            ' one.
+            ' noOfIntervals is never below 1 because processBlock passes the buffered depth count
+            ' plus one.
             increment = difference / noOfIntervals
             getIncrement = increment
 
