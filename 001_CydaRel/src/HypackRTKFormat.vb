@@ -171,6 +171,7 @@ Public Class HypackRTKFormat
                         addRawFileToLog(hypackFileName)
                         writeFormattedOutput()
                         formattedOutput.Clear()
+                        interDepths.Clear()
                         ' getDateFromFile searches from currentLineNo, so the new header takes the
                         ' date of this POS line, not the first date in the input.
                         generateHeader()
@@ -251,6 +252,7 @@ Public Class HypackRTKFormat
                     addRawFileToLog(hypackFileName)
                     writeFormattedOutput()
                     formattedOutput.Clear()
+                    interDepths.Clear()
                     firstPos = True
                 End If
                 valueArray.Clear()
@@ -574,10 +576,11 @@ Public Class HypackRTKFormat
             ' Decimal minutes times 100, appended after the degrees so the text reads DDMM.mmmmm:
             ' 51° 30' 15" gives 30.25 minutes and 3025.00000.
             lat = (geodetics.LatitudeMinutes + geodetics.LatitudeSeconds / 60) * 100
-            ' A value below 1000 means fewer than 10 minutes, so a leading 0 is added.
+            ' A value below 1000 means fewer than 10 minutes, so the minutes are padded with zeros
+            ' to four places: 0.5 minutes gives 0050.00000.
             If lat < 1000 Then
                 latString &= "0"
-                latString &= formatter(lat, 3, 5)
+                latString &= formatter(lat, 3, 5).Replace(" ", "0")
             Else
                 latString &= formatter(lat, 4, 5)
             End If
@@ -587,7 +590,7 @@ Public Class HypackRTKFormat
             lon = (geodetics.LongitudeMinutes + geodetics.LongitudeSeconds / 60) * 100
             If lon < 1000 Then
                 lonString &= "0"
-                lonString &= formatter(lon, 3, 5)
+                lonString &= formatter(lon, 3, 5).Replace(" ", "0")
             Else
                 lonString &= formatter(lon, 4, 5)
             End If
@@ -607,35 +610,20 @@ Public Class HypackRTKFormat
             Dim hrsString As String
             Dim tempSplit() As String
             utcOffset = ceeMain.udUtcOffset.Value
-            ' Local seconds to UTC: with an offset of 10 h, 47282.5 s becomes 11282.5 s. Only
-            ' results above 86400 are wrapped; a negative result is kept.
+            ' Local seconds to UTC: with an offset of 10 h, 47282.5 s becomes 11282.5 s. Results
+            ' above 86400 or below 0 are wrapped into the day.
             totalTime = sec - utcOffset * 3600
             If totalTime > 86400 Then
                 totalTime -= 86400
+            ElseIf totalTime < 0 Then
+                totalTime += 86400
             End If
             ' Builds H, MM and SS.sssss with no padding on the hours: 11282.5 s gives 3 h, 08 min
             ' and 2.5 s, written as "30802.50000".
-            hrs = totalTime / 3600
-            hrsString = CStr(hrs)
-            tempSplit = Split(hrsString, ".")
-            timeString = tempSplit(0)
-            hrs = tempSplit(0)
-            totalTime = totalTime / 3600
-            totalTime = totalTime - hrs
-            hrs = totalTime * 60
-            hrsString = CStr(hrs)
-            tempSplit = Split(hrsString, ".")
-            hrs = tempSplit(0)
-            hrsString = CStr(hrs)
-            If hrs < 10 Then
-                timeString &= "0"
-                timeString &= hrsString.Substring(0, 1)
-            Else
-                timeString &= hrsString.Substring(0, 2)
-            End If
-            totalTime -= hrs / 60
-            hrs = totalTime * 3600
-            hrsString = formatter(hrs, 1, 5)
+            hrs = Math.Floor(totalTime / 3600)
+            Dim mins As Double = Math.Floor((totalTime - hrs * 3600) / 60)
+            timeString = hrs & mins.ToString("00")
+            hrsString = formatter(totalTime - hrs * 3600 - mins * 60, 1, 5)
 
             tempSplit = Split(hrsString, ".")
             ' Seconds below 10 get a leading 0, keeping two digits before the decimal point.
@@ -864,7 +852,9 @@ Public Class HypackRTKFormat
     Protected Function getTimeFromFile() As String
         Dim sValueArray As New ArrayList
         Dim index As Integer
-        For index = 0 To unformattedInput.Count - 1
+        ' Like getDateFromFile, the search starts at currentLineNo, so each file takes its own
+        ' start time.
+        For index = currentLineNo To unformattedInput.Count - 1
             ' Any line starting with "P" counts. If there is none, sValueArray is empty and
             ' reading index 2 throws, which generateHeader catches.
             If CStr(unformattedInput(index)).StartsWith("P") Then
