@@ -143,8 +143,8 @@ namespace ralroNor {
 
       nmea1[4] = nmea1[4].Insert(3, ",");
 
-      // The last field is emptied and the final two characters removed after joining, so the
-      // trailing field and the last character of the field before it are dropped.
+      // The last field is emptied and the trailing comma removed after joining, so only the
+      // trailing field is dropped.
       nmea1[nmea1.Length - 1] = "";
 
       // reconstruct
@@ -153,7 +153,7 @@ namespace ralroNor {
         nmea2 = nmea2 + "," + nmea_line;
       }
       nmea2 = nmea2.Remove(0, 1);
-      nmea2 = nmea2.Remove(nmea2.Length - 2, 2);
+      nmea2 = nmea2.Remove(nmea2.Length - 1, 1);
 
       return nmea2;
     }

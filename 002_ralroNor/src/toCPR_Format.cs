@@ -266,7 +266,7 @@ namespace ralroNor
             DirectoryInfo DI = new DirectoryInfo(filePath);
             foreach (FileInfo file in DI.GetFiles("*.*"))
             {
-                if (file.FullName == (outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv"))
+                if (file.FullName == (outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv"))
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -336,8 +336,8 @@ namespace ralroNor
 
                 File.Delete(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
     
-                summaryString = summaryString + outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv created \r\n";
-                fileNames += getOutuptFileName(fileName) + ".csv,"; 
+                summaryString = summaryString + outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv created \r\n";
+                fileNames += getOutuptFileName(fileName) + "_Average.csv,"; 
             }
             catch (Exception ex)
             {
@@ -495,10 +495,9 @@ namespace ralroNor
                         writer.WriteLine(";PROJ PARAM Dx:           " + dX   +  "    Dy :           " + dY +  "    Dz :           " + dZ );
                         writerEvent.WriteLine(";PROJ PARAM Dx:           " + dX + "    Dy :           " + dY + "    Dz :           " + dZ);
 
-                        // The Scal field repeats dCMScale; scaleFactor is not printed anywhere in
-                        // the header.
-                        writer.WriteLine(";PROJ PARAM Rx:           " + rX + "    Ry :           " + rY + "    Rz :           " + rZ + "   Scal  :         " + dCMScale);
-                        writerEvent.WriteLine(";PROJ PARAM Rx:           " + rX + "    Ry :           " + rY + "    Rz :           " + rZ + "   Scal  :         " + dCMScale);
+                        // The Scal field is the transform's scale, as in the Evlatec header.
+                        writer.WriteLine(";PROJ PARAM Rx:           " + rX + "    Ry :           " + rY + "    Rz :           " + rZ + "   Scal  :         " + scaleFactor);
+                        writerEvent.WriteLine(";PROJ PARAM Rx:           " + rX + "    Ry :           " + rY + "    Rz :           " + rZ + "   Scal  :         " + scaleFactor);
 
       
                         writer.WriteLine(";PROJ PARAM Latency:      0.00");
@@ -932,12 +931,12 @@ namespace ralroNor
                                 string[] newChars = newString.Split(' ');
 
                                 dataFree.update_heavePitchRoll(strings[2], newChars[4], newChars[5], newChars[6], writer);
-                                dataEventFree.update_heavePitchRoll(strings[2], newChars[4], newChars[5], newChars[6], writerEvent);
+                                dataEventFree.update_heavePitchRoll(lastEventLine, newChars[4], newChars[5], newChars[6], writerEvent);
                             }
                             else if (strings.Length == 7)
                             {
                                 dataFree.update_heavePitchRoll(strings[2], strings[4], strings[5], strings[6], writer);
-                                dataEventFree.update_heavePitchRoll(strings[2], strings[4], strings[5], strings[6], writerEvent);
+                                dataEventFree.update_heavePitchRoll(lastEventLine, strings[4], strings[5], strings[6], writerEvent);
                             }
                         }
                         catch (Exception ex)
@@ -1098,6 +1097,8 @@ namespace ralroNor
 
                     }
                 }
+                // Rows are written when the time changes, so the last one is written here.
+                dataFree.writeLine(writer);
             }
             catch (Exception ex)
             {
@@ -1216,13 +1217,15 @@ namespace ralroNor
                                             avgData.ellipsoidHeight += 0 + gga.meanSeaLevel;
                                         }
                                      
+                                    // gpsTime is hhmmss.ss; the span is taken in seconds from midnight.
+                                    double gpsSeconds = Math.Floor(gga.gpsTime / 10000) * 3600 + Math.Floor(gga.gpsTime / 100) % 100 * 60 + gga.gpsTime % 100;
                                     // A gpsTime of exactly 0 is taken to mean "no start yet", so a
                                     // first fix at time 0 is replaced by the next one.
                                     if (avgData.obTimeStart == 0)
                                     {
-                                        avgData.obTimeStart = gga.gpsTime;
+                                        avgData.obTimeStart = gpsSeconds;
                                     }
-                                    avgData.obTimeEnd = gga.gpsTime;
+                                    avgData.obTimeEnd = gpsSeconds;
 
                                     avgData.count++;
                                     break;

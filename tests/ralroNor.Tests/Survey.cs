@@ -1,0 +1,47 @@
+using System;
+using System.IO;
+
+namespace ralroNor.Tests
+{
+    /// <summary>
+    /// Runs the library the way ceeMain.processSelectedData does, with the wizard's default grid
+    /// (UTM zone 56) and spheroid (WGS-84), on a sample copied into a new folder.
+    /// </summary>
+    static class Survey
+    {
+        public static string CopySample(string name)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "ralronor-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            string data = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "csc");
+            File.Copy(Path.Combine(data, name), Path.Combine(dir, name));
+            string envelope = Path.Combine(data, Path.GetFileNameWithoutExtension(name));
+            if (Directory.Exists(envelope))
+            {
+                Directory.CreateDirectory(Path.Combine(dir, Path.GetFileNameWithoutExtension(name)));
+                foreach (string file in Directory.GetFiles(envelope))
+                    File.Copy(file, Path.Combine(dir, Path.GetFileNameWithoutExtension(name), Path.GetFileName(file)));
+            }
+            return dir;
+        }
+
+        public static toCPR_Format Cpr()
+        {
+            toCPR_Format cpr = new toCPR_Format();
+            cpr.setTransformationVariables(6378137, 298.257223563, 153, 0, 0.9996, 10000000, 500000, 0, 0, 0, 0, 0, 0, 0);
+            return cpr;
+        }
+
+        public static toMiraZoFormat MiraZo()
+        {
+            toMiraZoFormat miraZo = new toMiraZoFormat();
+            miraZo.setTransformationVariables(6378137, 298.257223563, 153, 0, 0.9996, 10000000, 500000, 0, 0, 0, 0, 0, 0, 0);
+            return miraZo;
+        }
+
+        public static string[] Read(string dir, string name)
+        {
+            return File.ReadAllLines(Path.Combine(dir, name));
+        }
+    }
+}
