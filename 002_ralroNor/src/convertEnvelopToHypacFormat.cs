@@ -60,8 +60,8 @@ namespace ralroNor {
       mk3DataZero.time = 0;
       mk3DataZero.draft = 0;
       mk3DataZero.unit = 0;
-      // SW, EOS and draft of the blank record are overwritten from the last real record each time
-      // one is written; only the samples stay zero.
+      // SW, EOS and draft of the blank record are overwritten from the last real record, and its
+      // channel set to the one being read, each time one is written; only the samples stay zero.
       mk3DataZero.SW = 30;
       mk3DataZero.EOS = 30;
       mk3DataZero.no_samples = 1600;
@@ -80,9 +80,9 @@ namespace ralroNor {
       // check the directory exsits
       DirectoryInfo di = new DirectoryInfo(filePath);
       foreach (DirectoryInfo dirInfo in di.GetDirectories()) {
-        // Compares full paths by string, so filePath must be written exactly as DirectoryInfo
-        // reports it, without a trailing separator.
-        if (dirInfo.FullName == filePath + "\\" + fileName) {
+        // Every entry lies directly in filePath, so its name alone identifies it, whatever
+        // separator the platform uses in full paths.
+        if (dirInfo.Name == fileName) {
           directoryFound = 1;
           break;
         }
@@ -216,6 +216,7 @@ namespace ralroNor {
         // write the dummy mk3 format stream
         bw.Write(mk3DataZero.dummy);
         bw.Write(mk3DataZero.version);
+        mk3DataZero.depth_no = (byte)esHFoLFtoRead;
         bw.Write(mk3DataZero.depthNo_zeroIndexed());        // works for both esHF and esLF
         mk3DataZero.time = (uint)time_;
         bw.Write(mk3DataZero.time);
@@ -301,6 +302,7 @@ namespace ralroNor {
       // write the dummy mk3 format stream
       bw.Write(mk3DataZero.dummy);
       bw.Write(mk3DataZero.version);
+      mk3DataZero.depth_no = (byte)esHFoLFtoRead;
       bw.Write(mk3DataZero.depthNo_zeroIndexed());        // works for both esHF and esLF
       mk3DataZero.time = (uint)time_;
       bw.Write(mk3DataZero.time);

@@ -253,7 +253,7 @@ namespace ralroNor
 			
 			gstStdDevLat = saNmeaParts[6];
 			gstStdDevLon = saNmeaParts[7];
-			gstStdDevAlt = saNmeaParts[8];
+			gstStdDevAlt = saNmeaParts[8].Split('*')[0];
 		}
 	}
 }
