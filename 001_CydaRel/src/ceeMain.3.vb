@@ -80,8 +80,10 @@ Partial Public Class ceeMain
             clearFileDetails()
             Dim i As Short
             Dim currentFile As String
-            For i = 0 To lvSelected.Items.Count - 1
-                gbFileInfo.Text = lvSelected.Items(0).Text
+            ' Starts at the clicked row; lvProcessing lists the selected files in the same order.
+            If lvProcessing.SelectedIndices.Count > 0 Then i = lvProcessing.SelectedIndices(0)
+            For i = i To lvSelected.Items.Count - 1
+                gbFileInfo.Text = lvSelected.Items(i).Text
                 currentFile = lvSelected.Items(i).Text
                 processUtils = New FileUtils(currentFile, txtDirectoryStep1.Text)
                 If RadioButtonCeeScpoe.Checked Then
