@@ -488,12 +488,12 @@ Partial Public Class ceeMain
     End Sub
 
     ''' <summary>
-    ''' The folder is normalised to end in exactly one backslash, so "C:\Data" does not accept
-    ''' "C:\Data2\f.txt". The length test requires a name after the folder, so the folder itself is
-    ''' refused. Case is ignored because Windows paths are case-insensitive.
+    ''' The folder is normalised to end in exactly one separator of the platform's own, so "C:\Data"
+    ''' does not accept "C:\Data2\f.txt". The length test requires a name after the folder, so the
+    ''' folder itself is refused. Case is ignored because Windows paths are case-insensitive.
     ''' </summary>
     Private Function isInsideFolder(ByVal folder As String, ByVal filePath As String) As Boolean
-        Dim baseFull As String = System.IO.Path.GetFullPath(folder & "\").TrimEnd("\"c, "/"c) & "\"
+        Dim baseFull As String = System.IO.Path.GetFullPath(folder & "\").TrimEnd("\"c, "/"c) & System.IO.Path.DirectorySeparatorChar
         Dim fileFull As String = System.IO.Path.GetFullPath(filePath)
         Return fileFull.Length > baseFull.Length AndAlso fileFull.StartsWith(baseFull, StringComparison.OrdinalIgnoreCase)
     End Function

@@ -41,6 +41,9 @@ Partial Public Class ceeMain
     ''' <remarks></remarks>
     Private Sub timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer.Tick
         lblTime.Text = generateNewTime()
+        ' Mono's SerialPort raises no DataReceived, so data waiting at the port is handed to that
+        ' handler on each tick of the capture.
+        If sePortCtrl.IsOpen AndAlso sePortCtrl.BytesToRead > 0 Then sePortCtrl_DataReceived(sePortCtrl, Nothing)
     End Sub
     ''' <summary>
     ''' Capture the processing that takes place and set it on the form.
