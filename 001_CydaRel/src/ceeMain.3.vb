@@ -377,7 +377,7 @@ Partial Public Class ceeMain
                     'Is this line a header row? 
                     If currentLine(0) = ";" Then
                         ' Stores the finished list before a new header run replaces it.
-                        If i > 0 And isNewFile Then
+                        If Not al Is Nothing And isNewFile Then
                             files.Add(al)
                             al = Nothing
                         End If

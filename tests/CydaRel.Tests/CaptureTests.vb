@@ -29,10 +29,11 @@ Public Class CaptureTests
         Return frm
     End Function
 
+    ''' <summary>The stream begins with an empty line before the first log's header.</summary>
     <Fact>
     Public Sub StopSplitsTheStreamIntoItsLogsNamedFromTheirHeaders()
         Dim folder As String = NewFolder()
-        Using frm As Global.CydaRel.ceeMain = CaptureAndStop(Log("dl1.cee", "LINE0001.cee") & Log("dl2.cee", "HARB0315.cee"), folder)
+        Using frm As Global.CydaRel.ceeMain = CaptureAndStop(vbLf & Log("dl1.cee", "LINE0001.cee") & Log("dl2.cee", "HARB0315.cee"), folder)
             Assert.Equal(New String() {"dl1.cee", "dl2.cee"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
             Assert.Equal(Log("dl1.cee", "LINE0001.cee").Replace(vbLf, Environment.NewLine), File.ReadAllText(Path.Combine(folder, "dl1.cee")))
             Assert.Equal(Log("dl2.cee", "HARB0315.cee").Replace(vbLf, Environment.NewLine), File.ReadAllText(Path.Combine(folder, "dl2.cee")))
