@@ -611,9 +611,9 @@ Public Class HypackRTKFormat
             Dim tempSplit() As String
             utcOffset = ceeMain.udUtcOffset.Value
             ' Local seconds to UTC: with an offset of 10 h, 47282.5 s becomes 11282.5 s. Results
-            ' above 86400 or below 0 are wrapped into the day.
+            ' of 86400 or more, or below 0, are wrapped into the day.
             totalTime = sec - utcOffset * 3600
-            If totalTime > 86400 Then
+            If totalTime >= 86400 Then
                 totalTime -= 86400
             ElseIf totalTime < 0 Then
                 totalTime += 86400

@@ -20,6 +20,7 @@ namespace ralroNor {
 
     // Output - read by external procedures.
     public string errorRead;           // error string to be read
+    public bool binCreated { get { return bw != null; } } // the envelope .bin file was opened
 
     // private varables
     private BinaryReader br;

@@ -916,7 +916,7 @@ namespace ralroNor
                         {
                             // Handles a six-field HCP line where two values run together without a
                             // space: a space is put in front of the '-' that follows the ':' and
-                            // the space after it, giving separate heave, pitch and roll.
+                            // the space after it, giving separate heave, roll and pitch.
                             if (strings.Length == 6 && strings[4].Length > 5)
                             {
 
@@ -930,13 +930,13 @@ namespace ralroNor
                                 string newString = line.Substring(0, withSpaceIdx) + " " + line.Substring(withSpaceIdx, line.Length - withSpaceIdx);
                                 string[] newChars = newString.Split(' ');
 
-                                dataFree.update_heavePitchRoll(strings[2], newChars[4], newChars[5], newChars[6], writer);
-                                dataEventFree.update_heavePitchRoll(lastEventLine, newChars[4], newChars[5], newChars[6], writerEvent);
+                                dataFree.update_heavePitchRoll(strings[2], newChars[4], newChars[6], newChars[5], writer);
+                                dataEventFree.update_heavePitchRoll(lastEventLine, newChars[4], newChars[6], newChars[5], writerEvent);
                             }
                             else if (strings.Length == 7)
                             {
-                                dataFree.update_heavePitchRoll(strings[2], strings[4], strings[5], strings[6], writer);
-                                dataEventFree.update_heavePitchRoll(lastEventLine, strings[4], strings[5], strings[6], writerEvent);
+                                dataFree.update_heavePitchRoll(strings[2], strings[4], strings[6], strings[5], writer);
+                                dataEventFree.update_heavePitchRoll(lastEventLine, strings[4], strings[6], strings[5], writerEvent);
                             }
                         }
                         catch (Exception ex)

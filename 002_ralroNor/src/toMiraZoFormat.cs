@@ -229,19 +229,23 @@ namespace ralroNor
 
                 cHypack.closeFile();
 
-                this.summaryString = this.summaryString + outputDirectory + "\\" + getOutuptFileName(fileName) + ".bin created \r\n";
-                if (this.fileNames == "")
+                // Only a .bin that the envelope converter opened is named.
+                if (cHypack.binCreated)
                 {
-                    this.fileNames = this.fileNames + getOutuptFileName(fileName) + ".bin"; ;
-                }
-                else
-                {
-                    this.fileNames = this.fileNames + "," + getOutuptFileName(fileName) + ".bin";
+                    this.summaryString = this.summaryString + outputDirectory + "\\" + getOutuptFileName(fileName) + ".bin created \r\n";
+                    if (this.fileNames == "")
+                    {
+                        this.fileNames = this.fileNames + getOutuptFileName(fileName) + ".bin"; ;
+                    }
+                    else
+                    {
+                        this.fileNames = this.fileNames + "," + getOutuptFileName(fileName) + ".bin";
+                    }
                 }
 
                 this.summaryString = this.summaryString + cHypack.errorRead;
 
-                // A critical error is reported only after the .bin name has been added to
+                // A critical error is reported only after a written .bin has been added to
                 // fileNames.
                 if (errorID == ERROR_ID_CRITICAL)
                 {

@@ -47,13 +47,18 @@ Public Class HypackFormatTests
         End Using
     End Sub
 
+    ''' <summary>UTC times below 0 wrap into the previous day, and from 24:00:00 on into the next.</summary>
     <Fact>
-    Public Sub LocalTimesBeforeTheOffsetWrapIntoThePreviousUtcDay()
-        Using MainForm(10)
+    Public Sub LocalTimesWrapIntoThePreviousOrNextUtcDay()
+        Using frm As Global.CydaRel.ceeMain = MainForm(10)
             Dim raw As String() = ReadLines(Convert("HARB0315.cee", "HYPACK", "NO Filter"), "HARB0315_15MAR07_01.RAW")
             Assert.Equal(New String() {"221558.00000", "221559.00000", "221600.00000", "221601.00000"},
                          Lines(raw, "RAW").Select(Function(l) Fields(l)(7)).ToArray())
             Assert.Contains("TND 08:15:58.00 03/15/07 -600", raw)
+
+            frm.udUtcOffset.Value = -10
+            raw = ReadLines(Convert("AFTN0315.cee", "HYPACK", "NO Filter"), "AFTN0315_15MAR07_01.RAW")
+            Assert.Equal(New String() {"235959.00000", "00000.00000"}, Lines(raw, "RAW").Select(Function(l) Fields(l)(7)).ToArray())
         End Using
     End Sub
 

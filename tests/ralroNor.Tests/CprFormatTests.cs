@@ -76,12 +76,17 @@ namespace ralroNor.Tests
             AssertSummaryNamesExistingFiles(cpr, dir, "SV240315_01_Average.csv");
         }
 
+        /// <summary>
+        /// HCP lines hold heave, roll, pitch; the last row comes from one whose heave and roll run
+        /// together, row 4 from one with seven fields.
+        /// </summary>
         [Fact]
         public void TheLastRecordOfTheFileIsWritten()
         {
             string dir = Survey.CopySample(Sample);
             Convert(dir, "NO Filter");
-            Assert.Equal("20:00:02.600,31,,,,,,,,,,,,,,,,,,,,,,,0010U,-0015,0040", Rows(dir, "SV240315_01.csv").Last());
+            Assert.Equal("20:00:02.600,31,,,,,,,,,,,,,,,,,,,,,,,0010U,0040,-0015", Rows(dir, "SV240315_01.csv").Last());
+            Assert.Equal("19:59:58.100,4,,,,,,,,,,,,,,,,,,,,,,,0012U,0056,0034", Rows(dir, "SV240315_01.csv")[3]);
         }
 
         [Fact]

@@ -29,6 +29,11 @@ namespace ralroNor.Tests
             return Survey.Read(dir, "SYD01_20231105_101530.RAW").Where(l => l.StartsWith(prefix)).ToArray();
         }
 
+        static string Summary(string dir)
+        {
+            return File.ReadAllText(Directory.GetFiles(dir, "Summary_*.txt").Single());
+        }
+
         [Fact]
         public void HypackWritesPositionsAndQualityWithoutTheChecksum()
         {
@@ -40,6 +45,7 @@ namespace ralroNor.Tests
             Assert.Equal("EC2 1 36932.050 12.44 0", Lines(dir, "EC2")[2]);
             Assert.Empty(Lines(dir, "KTC"));
             Assert.False(File.Exists(Path.Combine(dir, "SYD01_20231105_101530.bin")));
+            Assert.DoesNotContain(".bin", Summary(dir));
         }
 
         [Fact]
@@ -72,6 +78,7 @@ namespace ralroNor.Tests
                          records.Select(r => r.Item2));
             Assert.Equal(Tuple.Create((byte)1, 36931050u, (ushort)1600, (ushort)0), records[3]);
             Assert.Equal(Tuple.Create((byte)1, 36930050u, (ushort)100, (ushort)299), records[1]);
+            Assert.Contains(dir + "\\SYD01_20231105_101530.bin created", Summary(dir));
         }
 
         [Fact]
