@@ -149,7 +149,7 @@ Public Sub performAnalysis()
                         ' ES lines are kept with no format check, even inside a bad sequence. They
                         ' are still lost when that group goes bad, because only posArr(0)
                         ' survives.
-                        If sLine.Chars(1) = "S"c Then
+                        If sLine.Length > 1 AndAlso sLine.Chars(1) = "S"c Then
                             posArr.Add(sLine)
                         Else
                             '2006/02/27 add else if NOT bHasBadPos

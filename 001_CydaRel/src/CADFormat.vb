@@ -162,6 +162,7 @@ Public Class CADFormat
 
         'extract values from data line
         values = removeBlankValues(Split(CStr(unformattedInput(i)), " "))
+        If values.Count = 0 Then Continue For
 
         'process position lines
         If values(0) = "POS" Then
@@ -204,6 +205,7 @@ Public Class CADFormat
     Catch ex As Exception
       MsgBox("Error processing data.", MsgBoxStyle.Exclamation)
       Log.logError(ex, "HypackFormat.processData()")
+      Throw
     End Try
   End Sub
 
@@ -251,6 +253,7 @@ Public Class CADFormat
       MsgBox("Error writing formatted output file.", MsgBoxStyle.Exclamation)
       Globals.summary.addUnsuccessfulFile(hypackAbsolutePath)
       Log.logError(ex, "HypackFormat.writeFormattedOutput()")
+      If Not sWriter Is Nothing Then sWriter.Close()
     End Try
   End Sub
 
@@ -273,6 +276,8 @@ Public Class CADFormat
     Catch ex As Exception
       MsgBox("Error extracting " & inputFileName & " file data.", MsgBoxStyle.Exclamation)
       Log.logError(ex, "HypackFormat.extractFileData()")
+      If Not sReader Is Nothing Then sReader.Close()
+      Throw
     End Try
   End Sub
 
@@ -304,6 +309,7 @@ Public Class CADFormat
       '-------------------------------------------
       'generate DEV
       headerline = "DEV 0 220 ""Evlatec Pro"""
+      formattedOutput.Add(headerline)
       '	<port number> <baudrate> <echosounder name>
       'port number: The device port number is never used by HYPACK, Inc. but may be set to zero (0)
       'baud rate: These are the echosounder baud rates
@@ -380,6 +386,9 @@ Public Class CADFormat
       End If
 
       '---------------------------------------------------------
+      ' The signed degrees, minutes and seconds of both axes go through the geodetics object.
+      geodetics.CalculateGrid(antlat, antlon, antheight, antmood, antvood, antuood)
+
       'write out line
       outputline &= Globals.formatter(Globals.getSecondsFromMidnight(CStr(values(2))), 5, 2) & vbTab
       outputline &= Globals.formatter(geodetics.Easting, 8, 2) & " "
@@ -496,6 +505,7 @@ Public Class CADFormat
       Return depth
     Catch ex As Exception
       Log.logError(ex, "HypackFormat.extractDepth()")
+      Throw
     End Try
   End Function
 

@@ -18,17 +18,21 @@ Public Class CM_Test
         Dim zon As ZoneDetails
         Dim util As FileUtils
 
-        ' Empty or non-numeric boxes make these conversions throw. txtDegs and txtZoneWidth start
-        ' empty.
-        lon.degrees = CInt(txtDegs.Text)
-        lon.minutes = CInt(txtMins.Text)
-        lon.seconds = CDbl(txtSecs.Text)
-        ' Only an exact "E" counts as east; anything else, including "e", is west.
-        lon.isEast = (cmbLon.Text = "E")
+        ' Empty or non-numeric boxes are reported instead of converted. txtDegs and txtZoneWidth
+        ' start empty.
+        Try
+            lon.degrees = CInt(txtDegs.Text)
+            lon.minutes = CInt(txtMins.Text)
+            lon.seconds = CDbl(txtSecs.Text)
+            ' Only an exact "E" counts as east; anything else, including "e", is west.
+            lon.isEast = (cmbLon.Text = "E")
 
-        zon = util.calculateCM(lon, CInt(txtZoneWidth.Text))
-        lblCM.Text = zon.centralmeridian
-        lblZone.Text = zon.zoneno
+            zon = util.calculateCM(lon, CInt(txtZoneWidth.Text))
+            lblCM.Text = zon.centralmeridian
+            lblZone.Text = zon.zoneno
+        Catch ex As InvalidCastException
+            MsgBox("Please enter numbers for the longitude and the zone width.", MsgBoxStyle.Information)
+        End Try
 
     End Sub
 End Class

@@ -106,6 +106,11 @@ Public Class EvlatecFormat
                         truncateExtraDepths()
                     End If
                 End If
+                ' A failed line leaves the output incomplete, so it is not written.
+                If bError Then
+                    Globals.summary.addUnsuccessfulFile(evlatecAbsolutePath)
+                    Exit Sub
+                End If
                 ' Interpolate is given the output path, so it must run after the file has been
                 ' written.
                 writeFormattedOutput()
@@ -143,7 +148,7 @@ Public Class EvlatecFormat
 
             For i = iNoInputHeaderLines To unformattedInput.Count - 1
                 ' bError is set by the builder functions, so one failing line stops the loop.
-                ' process() still trims and writes whatever was built before it.
+                ' process() then records the file as unsuccessful instead of writing it.
                 If bError Then
                     ' only treat input file as failure if problem of FUNDAMENTAL type
                     ' encountered - latitude / longitude etc
@@ -280,7 +285,8 @@ Public Class EvlatecFormat
             beginArray = removeBlankValues(Split(currLine, " "))
             endArray = removeBlankValues(Split(stopYStr, " "))
 
-            ' numintervals counts the steps from the first line of the block to the last. For
+            ' numintervals counts the steps from the first line of the block to the last; the
+            ' event line takes none and is placed at the line that follows it. For
             ' example, with the block [P, D, EVENT, D, P], numintervals is 3 and eventindex is
             ' 2. A begin easting of 1000 and an end easting of 1030 then give 1000 + 10 * 2 =
             ' 1020.
@@ -311,7 +317,7 @@ Public Class EvlatecFormat
                 deltatime = intervals / numintervals
             Else
                 offsetX = deltaX / 2
-                offsetY = deltaX / 2
+                offsetY = deltaY / 2
                 deltatime = 1
 
             End If
@@ -677,6 +683,7 @@ Public Class EvlatecFormat
             bError = True
             MsgBox("Error extracting " & inputFileName & " file data.", MsgBoxStyle.Exclamation)
             Log.logError(ex, "EvlatecFormat.extractFileData()")
+            If Not sReader Is Nothing Then sReader.Close()
         End Try
     End Sub
 
@@ -858,6 +865,8 @@ Public Class EvlatecFormat
 
                     If osSettings.filter = "LF Only" Then
                         currfix = currfix & "0.00".PadLeft(7)
+                        ' The LF depth is the second of the two.
+                        index = index + 1
 
                         If CDbl(tempArray(index)) > 999.99 Then
                             currfix = currfix & sBadDpt.PadLeft(7) & " "
@@ -865,8 +874,6 @@ Public Class EvlatecFormat
                         Else
                             currfix = currfix & formatter(CDbl(tempArray(index)), 3, 2).PadLeft(7) & " "
                         End If
-
-                        index = index + 1
                     End If
 
                 ElseIf inFDetails.echosounders = "(HF Only)" Or inFDetails.echosounders = "(LF Only)" Or inFDetails.echosounders = "(SINGLE)" Then

@@ -95,8 +95,8 @@ Public Class FileUtils
         End Try
     End Sub
     ''' <summary>
-    ''' Loads every line into alFile. A read failure is swallowed, leaving alFile with only the
-    ''' lines read before the failure.
+    ''' Loads every line into alFile. A read failure is reported and logged, and alFile keeps only
+    ''' the lines read before the failure.
     ''' </summary>
     Protected Sub convertFileToList()
         'Convert the file into an ArrayList
@@ -110,6 +110,8 @@ Public Class FileUtils
             End While
             sReader.Close()
         Catch exp As Exception
+            MsgBox("Error extracting " & sFileName & " file data.", MsgBoxStyle.Exclamation)
+            Log.logError(exp, "FileUtils.convertFileToList()")
         End Try
     End Sub
 
@@ -274,7 +276,7 @@ Public Class FileUtils
     ''' Works out the zone number and central meridian from a longitude and a zone width in
     ''' degrees. West longitudes are made negative first.
     ''' </summary>
-    Public Function calculateCM(ByVal longitude As Longitude, ByVal zonewidth As Integer) As ZoneDetails
+    Public Shared Function calculateCM(ByVal longitude As Longitude, ByVal zonewidth As Integer) As ZoneDetails
         Dim details As ZoneDetails
         Dim Azimuth As Boolean = True
         Dim cm As Integer

@@ -223,13 +223,15 @@ Public Class Geodetics
             A4 = 15 * (eccentricity ^ 2 + 3 * eccentricity ^ 3 / 4) / 256
             A6 = 35 * eccentricity ^ 3 / 3072
 
+            ' A longitude on the other side of ±180° is turned by a full circle into the
+            ' hemisphere that IsEast names, which keeps the meridian.
             If (Me.IsEast) Then
                 If dLonRads < 0 Then
-                    dLonRads = IIf(dLonRads < 0, Math.PI + dLonRads, dLonRads)
+                    dLonRads = IIf(dLonRads < 0, 2 * Math.PI + dLonRads, dLonRads)
                 End If
             Else
                 If dLonRads >= 0 Then
-                    dLonRads = IIf(dLonRads < 0, Math.PI - dLonRads, dLonRads)
+                    dLonRads = IIf(dLonRads > 0, dLonRads - 2 * Math.PI, dLonRads)
                 End If
             End If
 
@@ -353,6 +355,7 @@ Public Class Geodetics
 
             'compute ellipsoid height
             Me.dHeight = p * Math.Cos(dLatRads) + (c2 * Math.Sin(dLatRads)) - (dA * (Math.Sqrt(1 - (eccentricity * Math.Sin(dLatRads) * Math.Sin(dLatRads)))))
+            Me.transHeight = Me.dHeight
 
         Catch ex As Exception
             MsgBox("Error calculating spheroidal transforms.", MsgBoxStyle.Exclamation)
@@ -457,17 +460,12 @@ Public Class Geodetics
     Public Sub RadiansToLongitude()
         Try
             Dim d As Double = dLonRads * 180 / Math.PI
-            ' Whole degrees come from cutting the decimal text at ".", which truncates toward
-            ' zero; text with no "." is used whole. For −151.5 this gives −151 and leaves −0.5, so
+            ' Whole degrees are cut toward zero. For −151.5 this gives −151 and leaves −0.5, so
             ' minutes and seconds share the sign of degrees until the absolute values below.
-            Dim r As Integer = CStr(d).IndexOf(".")
-            If r < 0 Then r = CStr(d).Length
-            Me.iLonDegs = CStr(d).Substring(0, r)
+            Me.iLonDegs = Fix(d)
             d = d - iLonDegs
             d = d * 60
-            r = CStr(d).IndexOf(".")
-            If r < 0 Then r = CStr(d).Length
-            Me.iLonMins = CStr(d).Substring(0, r)
+            Me.iLonMins = Fix(d)
             d = d - iLonMins
             Me.dLonSecs = Math.Round((d * 60), 4)
             Me.iLonDegs = IIf(Me.iLonDegs < 0, -1 * Me.iLonDegs, Me.iLonDegs)
@@ -490,14 +488,10 @@ Public Class Geodetics
     Public Sub RadiansToLatitude()
         Try
             Dim d As Double = dLatRads * 180 / Math.PI
-            Dim r As Integer = CStr(d).IndexOf(".")
-            If r < 0 Then r = CStr(d).Length
-            Me.iLatDegs = CStr(d).Substring(0, r)
+            Me.iLatDegs = Fix(d)
             d = d - iLatDegs
             d = d * 60
-            r = CStr(d).IndexOf(".")
-            If r < 0 Then r = CStr(d).Length
-            Me.iLatMins = CStr(d).Substring(0, r)
+            Me.iLatMins = Fix(d)
             d = d - iLatMins
             Me.dLatSecs = Math.Round((d * 60), 4)
             Me.iLatDegs = IIf(Me.iLatDegs < 0, -1 * Me.iLatDegs, Me.iLatDegs)

@@ -203,7 +203,8 @@ Module Globals
         Dim itemaststr As String
         Dim dpiterator As Short = 0
         Try
-            itemaststr = CStr(rawno)
+            ' Plain digits with a "." whatever the culture; no exponent form.
+            itemaststr = rawno.ToString("0.###############", Globalization.CultureInfo.InvariantCulture)
             increment = itemaststr.IndexOf(".")
             If (increment = -1) Then  'non decimal number. Add decimal point and necessary zeros.
                 If (decimalplaces > 0) Then
@@ -215,9 +216,9 @@ Module Globals
             Else 'decimal number. Add Decimal point and necessary zeros.
                 itemast = itemaststr.Substring(increment + 1)
                 If (itemast.Length > decimalplaces) Then 'round to required number of decimal places.
-                    ' Rounding can drop the point entirely, e.g. 2.99996 to 4 dp gives "3", which
-                    ' is why the point is searched for again below.
-                    itemaststr = roundStrDbl(itemaststr, decimalplaces)
+                    ' Rounding to 0 dp drops the point entirely, e.g. 2.6 gives "3", which is why
+                    ' the point is searched for again below.
+                    itemaststr = Decimal.Round(CDec(rawno), decimalplaces).ToString(Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 'recalculate the increment

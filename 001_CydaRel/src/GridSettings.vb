@@ -180,7 +180,7 @@ Public Class GridSettings
 
             ' Ask to qverwrite an existing setting
             ' ************************************************
-            If System.IO.File.Exists(settingsDir & "\" & txtSettingName.Text & settingsExt) Then
+            If System.IO.File.Exists(settingsDir & "\" & Trim(txtSettingName.Text) & settingsExt) Then
                 If MessageBox.Show("There is already a configuration setting with the name " & txtSettingName.Text & settingsExt & vbCrLf & _
                                    "Do you wish to overwrite it?", _
                                    "Confirm Overwrite", MessageBoxButtons.YesNo, _
@@ -334,7 +334,7 @@ Public Class GridSettings
     Private Sub tvSettings_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvSettings.DoubleClick
 
         ' Double-clicking the header node does nothing.
-        If tvSettings.SelectedNode.Tag <> "ROOT" Then
+        If Not tvSettings.SelectedNode Is Nothing AndAlso tvSettings.SelectedNode.Tag <> "ROOT" Then
             useSetting()
             Me.Close()
         End If

@@ -382,6 +382,7 @@ Public Class HypackRTKFormat
             bError = True
             MsgBox("Error extracting " & inputFileName & " file data.", MsgBoxStyle.Exclamation)
             Log.logError(ex, "HypackRTKFormat.extractFileData()")
+            If Not sReader Is Nothing Then sReader.Close()
         End Try
     End Sub
 
@@ -1067,6 +1068,15 @@ Public Class HypackRTKFormat
         Dim tempFileNoString As String
         Try
             bcfextindex = inputFileName.IndexOf(".")
+            tempfileDate = convertDate(firstPosDate) 'call the function to convert the date format
+            If StrComp(tempfileDate, hypackRawFileDate) Then
+                'Case new dates: numbering starts again from 1
+                hypackRawFileNo = 1
+                hypackRawFileDate = tempfileDate
+            Else
+                'date here is the same: the next number
+                hypackRawFileNo += 1
+            End If
             'Concatenate the filedate and sequence no.
             If hypackRawFileNo < 10 Then
                 tempFileNoString = "0"
@@ -1074,14 +1084,6 @@ Public Class HypackRTKFormat
                 tempFileNoString = ""
             End If
             tempFileNoString &= hypackRawFileNo
-            tempfileDate = convertDate(firstPosDate) 'call the function to convert the date format
-            If StrComp(tempfileDate, hypackRawFileDate) Then
-                'Case new dates
-                hypackRawFileNo += 1
-            Else
-                'date here is the same-implies start from zero
-                hypackRawFileNo = 1
-            End If
             'Calculate bcfext index
             bcfextindex = inputFileName.LastIndexOf(".")
             ' Layout: input name up to its last "." + "_" + date + "_" + number + ".RAW", e.g.

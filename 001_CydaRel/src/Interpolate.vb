@@ -209,7 +209,9 @@ Public Class Interpolate
                             PriorEastOrig = eastOrig
                             PriorNorthOrig = northOrig
 
-                        ElseIf inRecord.Substring(0, 3) = "EC1" OrElse inRecord.Substring(0, 3) = "EC2" Then
+                            ' Depths before the first position have no fix to step from, so they
+                            ' are buffered as text with the other records.
+                        ElseIf Not fixFlag AndAlso (inRecord.Substring(0, 3) = "EC1" OrElse inRecord.Substring(0, 3) = "EC2") Then
                             depthNo = depthNo + 1
                             addIntermediateToBlock(inRecord, fixNo, depthNo)
                         Else
@@ -235,7 +237,7 @@ Public Class Interpolate
 
         Try
 
-            changeHeaderFileName = line.Replace(".cpi", evlatecIntExt)
+            changeHeaderFileName = line.Replace(feCPR, feCPI)
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -472,6 +474,7 @@ Public Class Interpolate
             MsgBox("Error writing formatted output file.", MsgBoxStyle.Exclamation)
             summary.addUnsuccessfulFile(outFilePath)
             logError(ex, "EvlatecFormat.writeFormattedOutput()")
+            If Not outFS Is Nothing Then outFS.Close()
         End Try
     End Sub
 

@@ -113,7 +113,9 @@ Public Class Latency
         Dim lPadLine As Long
 
         Try
-            For n As Long = iNoOfHeaderLines To alFile.Count - 1 Step 1
+            ' The end is read again on every pass, so lines pushed down by padding are scanned too.
+            Dim n As Long = iNoOfHeaderLines
+            While n <= alFile.Count - 1
                 With CType(alFile(n), String)
                     If .StartsWith("POS") Then
 
@@ -135,7 +137,8 @@ Public Class Latency
                         lPadLine = n
                     End If
                 End With
-            Next
+                n += 1
+            End While
 
         Catch ex As Exception
             Log.logError(ex, "Latency.PadDepths()")
@@ -146,13 +149,14 @@ Public Class Latency
     Private Sub InsertEvents()
 
         Dim Events As CeeStructures.Events
+        Dim iDropped As Integer = 0
 
         Try
             For n As Long = 0 To alEvents.Count - 1 Step 1
                 Events = CType(alEvents.Item(n), CeeStructures.Events)
                 ' Events within the first shift lines after the header are dropped. The rest move
-                ' up by the shift.
-                If Events.eventindex > iNoOfHeaderLines + iLatencyShift Then alFile.Insert(Events.eventindex - iLatencyShift, Events.eventline)
+                ' up by the shift, and up one more line for each event dropped before them.
+                If Events.eventindex > iNoOfHeaderLines + iLatencyShift Then alFile.Insert(Events.eventindex - iLatencyShift - iDropped, Events.eventline) Else iDropped += 1
             Next
 
         Catch ex As Exception
@@ -258,9 +262,9 @@ Public Class Latency
                         depth.hfdepth = CType(sTokens.Item(2), String)
                         alDepths.Add(depth)
 
-                    ' In dual mode only EVENT lines are kept as events; other record types are
-                    ' skipped.
-                    Case "EVENT"
+                    ' As in single mode, every line other than POS or DPT counts as an event, so
+                    ' each depth entry stays with its own line.
+                    Case Else
                         eventdetail.eventline = CType(alFile.Item(n), String)
                         eventdetail.eventindex = n
                         alEvents.Add(eventdetail)
@@ -329,7 +333,7 @@ Public Class Latency
     End Sub
 
     ''' <summary>
-    ''' Read errors are swallowed, leaving the list empty or only partly filled.
+    ''' A read error is reported and logged; the list keeps the lines read before it.
     ''' </summary>
     Protected Sub ConvertFileToList()
 
@@ -349,6 +353,8 @@ Public Class Latency
 
             sReader.Close()
         Catch ex As Exception
+            MsgBox("Error extracting " & sFilePath & " file data.", MsgBoxStyle.Exclamation)
+            Log.logError(ex, "Latency.ConvertFileToList()")
         End Try
 
     End Sub

@@ -99,13 +99,16 @@ Module Log
 
     ''' <summary>
     ''' Expects a short time such as "h:mm AM". For example, "3:07 PM" gives "15:07", "12:30 AM"
-    ''' gives "00:30" and "9:05 AM" gives "09:05". On error it shows a message and returns Nothing.
+    ''' gives "00:30" and "9:05 AM" gives "09:05". A time with no suffix, such as "15:07", is
+    ''' already on the 24-hour clock and comes back unchanged. On error it shows a message and
+    ''' returns Nothing.
     ''' </summary>
     Private Function Get24HourTime(ByVal time As String) As String
 
         Dim sHR As String, sMN As String
 
         Try
+            If Char.IsDigit(time, time.Length - 1) Then Return time
 
             'convert hour to 24hr clock
             For n As Integer = 0 To time.IndexOf(":")

@@ -27,7 +27,7 @@ Public Class ProcessSummary
     Dim successfulFiles As New ArrayList
 
     Public Sub New()
-        summaryFilePath = Application.StartupPath & summaryFileName
+        summaryFilePath = Application.StartupPath & "\" & summaryFileName
         ' On OS major version 6 and later the default path moves to a folder under My Documents.
         If Environment.OSVersion.Version.Major >= 6 Then
             ' Set the temporary path
@@ -45,7 +45,7 @@ Public Class ProcessSummary
     End Sub
 
     Public Sub New(ByVal originals As ArrayList, ByVal fd As CeeStructures.FileDetails, ByVal gd As CeeStructures.GridDetails, ByVal sd As CeeStructures.SpheroidDetails, ByVal os As CeeStructures.OutputSettings)
-        summaryFilePath = Application.StartupPath & summaryFileName
+        summaryFilePath = Application.StartupPath & "\" & summaryFileName
         If Environment.OSVersion.Version.Major >= 6 Then
             ' Set the temporary path
             summaryFilePath = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\SYTAVEL BridaRel\"

@@ -422,27 +422,27 @@ Partial Public Class ceeMain
                 fileLine = CType(files(i), ArrayList)
                 ' A list with the same file name as the one before it is skipped, and the
                 ' following list is taken instead.
-                If i > 0 AndAlso fileLine(0) = prevFile Then
+                If i > 0 AndAlso Not fileLine Is Nothing AndAlso fileLine(0) = prevFile Then
                     i += 1
                     If i > files.Count - 1 Then Exit For
                     fileLine = CType(files(i), ArrayList)
                 End If
-                prevFile = fileLine(0)
                 If fileLine Is Nothing Then
                     displayMessage("Bad or corrupt file data." & vbCrLf & "Download was unsuccessful." & vbCrLf)
                     Exit Sub
                 Else
+                    prevFile = fileLine(0)
                     For j = 0 To fileLine.Count - 1
                         If multipleFile Then
                             exists = False
                             multipleFile = False
-                            displayMessage("Creating " & fileLine(j).ToString & vbNewLine)
+                            displayMessage("Creating " & CStr(fileLine(j)) & vbNewLine)
                             savePath = txtDirectoryStep1.Text & "\" & fileLine(j)
                             ' Rejects names that would resolve outside the download folder, such
                             ' as "..\x.txt". Nothing is written for that list, and the loop moves
                             ' on to the next one.
                             If Not isInsideFolder(txtDirectoryStep1.Text, savePath) Then
-                                displayMessage("Invalid file name " & fileLine(j).ToString & vbNewLine)
+                                displayMessage("Invalid file name " & CStr(fileLine(j)) & vbNewLine)
                                 Exit For
                             End If
                             If Not System.IO.Directory.Exists(txtDirectoryStep1.Text) Then

@@ -339,10 +339,9 @@ Partial Public Class ceeMain
 
             End If
 
-            ' CInt rounds to the nearest whole number, halves to even: "12.5" becomes 12 and
-            ' "12.6" becomes 13. Values beyond Integer range throw and are discarded by the catch
-            ' below.
-            If CInt(txtLatency.Text) > maxV OrElse CInt(txtLatency.Text) < minV Then
+            ' Rounded to the nearest whole number, halves to even, as CInt does below: "12.5"
+            ' becomes 12 and "12.6" becomes 13. Values beyond Integer range are out of range too.
+            If Math.Round(CDbl(txtLatency.Text)) > maxV OrElse Math.Round(CDbl(txtLatency.Text)) < minV Then
                 MessageBox.Show("Please enter a latency value in milliseconds " & vbCrLf & "between " & minV & " and " & maxV & ".", "Value out of range", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 txtLatency.Text = "0"
                 txtLatency.Focus()
@@ -392,12 +391,13 @@ Partial Public Class ceeMain
     ''' appended and the file closed again, so data written so far stays on disk between events.
     ''' </summary>
     Private Sub sePortCtrl_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles sePortCtrl.DataReceived
+        Dim sw As StreamWriter
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             isDataStreamed = True
             ' Append mode creates the file on first use and adds to it afterwards. streamFilePath
             ' must be set before data arrives.
-            Dim sw As New StreamWriter(streamFilePath, True)
+            sw = New StreamWriter(streamFilePath, True)
             ' ReadExisting returns whatever has arrived, which may end mid-line. Chunks are
             ' written unchanged, so line breaks come from the stream itself.
             Dim line As String = sePortCtrl.ReadExisting()
@@ -409,6 +409,7 @@ Partial Public Class ceeMain
             System.Windows.Forms.Cursor.Current = Cursors.Default
         Catch ex As Exception
             displayMessage(ex.Message)
+            If Not sw Is Nothing Then sw.Close()
         End Try
 
 

@@ -169,7 +169,7 @@ Partial Public Class SpheroidalSettings : Inherits System.Windows.Forms.Form
                 Exit Sub
             End If
 
-            If File.Exists(settingsDir & "\" & txtSettingName.Text & settingsExt) Then
+            If File.Exists(settingsDir & "\" & Trim(txtSettingName.Text) & settingsExt) Then
                 If MessageBox.Show("There is already a configuration setting with the name " & txtSettingName.Text & settingsExt & vbCrLf & _
                                     "Do you wish to overwrite it?", _
                                     "Confirm Overwrite", MessageBoxButtons.YesNo, _
@@ -282,7 +282,7 @@ Partial Public Class SpheroidalSettings : Inherits System.Windows.Forms.Form
     Private Sub tvSettings_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvSettings.DoubleClick
         ' Double-clicking the header node does nothing. Any other node applies the setting and
         ' hides the dialog.
-        If tvSettings.SelectedNode.Tag <> "ROOT" Then
+        If Not tvSettings.SelectedNode Is Nothing AndAlso tvSettings.SelectedNode.Tag <> "ROOT" Then
             useSetting()
             Me.Close()
         End If

@@ -75,7 +75,7 @@ Public Class HypackFormatTests
     Public Sub ADateChangeOrNewlineStartsAFileHoldingOnlyItsOwnDepthsAndStartTime()
         Using MainForm(0)
             Dim dir As String = Convert("MIDN0315.cee", "HYPACK", "NO Filter")
-            Dim second As String() = ReadLines(dir, "MIDN0315_16MAR07_02.RAW")
+            Dim second As String() = ReadLines(dir, "MIDN0315_16MAR07_01.RAW")
             Assert.Contains("TND 00:00:00.00 03/16/07 0", second)
             Assert.Equal("POS 0     0.000    502293.239  6961498.161", Lines(second, "POS")(0))
             Assert.Equal(New String() {"0.000", "0.250", "0.500", "0.750", "1.000", "1.250", "1.500", "1.750"},
