@@ -36,6 +36,12 @@ Public Class EvlatecFormatTests
     End Sub
 
     <Fact>
+    Public Sub LfOnlyWritesTheLowFrequencyDepthOnFixLines()
+        Dim fixes As String() = Lines(ReadLines(Convert("LINE0001.cee", "Evlatec", "LF Only"), "LINE0001.CLF"), "FIX")
+        Assert.Contains("DPT   0.00  12.85 ", fixes(0))
+    End Sub
+
+    <Fact>
     Public Sub InterpolationWritesTheCpiWithDepthsSpacedEvenlyUpToTheNextFix()
         Dim dir As String = Convert("LINE0001.cee", "Evlatec", "NO Filter", True)
         Assert.Empty(Directory.GetFiles(dir, "*.rai"))

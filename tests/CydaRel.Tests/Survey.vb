@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports CydaRel
 
 ''' <summary>
@@ -50,6 +51,27 @@ Public Module Survey
 
     Public Function ReadLines(ByVal dir As String, ByVal name As String) As String()
         Return File.ReadAllLines(Path.Combine(dir, name))
+    End Function
+
+    ''' <summary>
+    ''' Runs the action and answers each message box that it shows with the box's last button (OK,
+    ''' or No); returns the boxes' texts in order.
+    ''' </summary>
+    Public Function Answering(ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+                        texts.Add(CStr(box.GetType().GetField("msgbox_text", flags).GetValue(box)))
+                        CType(box.GetType().GetField("buttons", flags).GetValue(box), Button()).Last(Function(b) b IsNot Nothing).PerformClick()
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
     End Function
 
     ''' <summary>The text of the summary that createSummary wrote into the folder.</summary>

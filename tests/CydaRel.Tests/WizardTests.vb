@@ -27,4 +27,17 @@ Public Class WizardTests
         End Using
     End Sub
 
+    ''' <summary>The central-meridian form behind the test screens, whose boxes start empty.</summary>
+    <Fact>
+    Public Sub CentralMeridianFormReportsEmptyBoxesAndWorksOutTheZone()
+        Using frm As New Global.CydaRel.CM_Test
+            frm.Show()
+            Assert.Equal(New String() {"Please enter numbers for the longitude and the zone width."}, Answering(AddressOf frm.btnCalc.PerformClick).ToArray())
+            frm.txtDegs.Text = "153"
+            frm.txtZoneWidth.Text = "6"
+            Assert.Empty(Answering(AddressOf frm.btnCalc.PerformClick))
+            Assert.Equal(New String() {"153", "56"}, New String() {frm.lblCM.Text, frm.lblZone.Text})
+        End Using
+    End Sub
+
 End Class
