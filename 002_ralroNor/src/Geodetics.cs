@@ -143,22 +143,21 @@ namespace ralroNor
 				double D = (35 * Math.Pow(eccentricity,3)) / 3072;
 				
 				
-				// For the eastern hemisphere a negative longitude is moved by adding pi. The
-				// western branch condition can never be true, so western longitudes pass through
-				// unchanged.
+				// A longitude on the other side of +-180 degrees is turned by a full circle into
+				// the hemisphere that IsEast names, which keeps the meridian.
 				if (IsEast)
 				{
 					if (dLonRads < 0)
 					{
-						dLonRads = Math.PI + dLonRads;
+						dLonRads = 2 * Math.PI + dLonRads;
 					}
 				}
 			
 				else
 				{
-					if (dLonRads >= 0.0 && dLonRads < 0.0)
+					if (dLonRads > 0.0)
 					{
-						dLonRads = - Math.PI - dLonRads;
+						dLonRads = dLonRads - 2 * Math.PI;
 					}
 				}
 				
@@ -284,6 +283,7 @@ namespace ralroNor
 				// The height overwrites dHeight, so calling CalculateTransform a second time
 				// shifts the position again starting from the already transformed values.
 				dHeight = dHeight - dA* Math.Sqrt(1 - this.eccentricity * Math.Sin(dLatRads) * Math.Sin(dLatRads));
+				transHeight = dHeight;
 			}
 			
 			catch

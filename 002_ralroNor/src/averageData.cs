@@ -138,10 +138,10 @@ namespace ralroNor {
       nmea1[0] = "POSGGA";
 
       // Splits degrees from minutes inside lat (two digits) and lon (three digits) so each becomes
-      // its own column.
-      nmea1[2] = nmea1[2].Insert(2, ",");
+      // its own column; a field too short for that, such as an empty one, gets its comma at the end.
+      nmea1[2] = nmea1[2].Insert(Math.Min(2, nmea1[2].Length), ",");
 
-      nmea1[4] = nmea1[4].Insert(3, ",");
+      nmea1[4] = nmea1[4].Insert(Math.Min(3, nmea1[4].Length), ",");
 
       // The last field is emptied and the trailing comma removed after joining, so only the
       // trailing field is dropped.

@@ -406,6 +406,9 @@ namespace ralroNor {
           newSoftware = true;
         }
 
+        // With a time shift the last slots get no sample of this record, so they are emptied first.
+        Array.Clear(mk3Data1.samples, 0, mk3Data1.samples.Length);
+
         // if LF data was more than 20 meters and the one sample or as desided the spi send is a 3200kB
         // a high and low at 25 kHz is combine together to emulate a 50 kHz link.
         if (cydaRel.spiDataLen == 3200) {

@@ -41,6 +41,7 @@ namespace ralroNor
 		public cprDataFields()
 		{
 			recNo = 1;
+			clearData();
 		}
 
 		/// <summary>

@@ -47,6 +47,7 @@ namespace ralroNor {
     public cprDataFieldsEvents() {
       // recNo starts at 1 and only grows when writeLine emits a line.
       recNo = 1;
+      clearData();
     }
 
     public void clearData() {

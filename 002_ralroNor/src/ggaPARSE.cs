@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 
 namespace ralroNor
 {
@@ -112,18 +113,18 @@ namespace ralroNor
 					return;
 				}
 				
-				gpsTime = System.Convert.ToDouble(saNmeaParts[1]);
+				gpsTime = System.Convert.ToDouble(saNmeaParts[1], CultureInfo.InvariantCulture);
 				
-				latitudeRaw = System.Convert.ToDouble(saNmeaParts[2]);
+				latitudeRaw = System.Convert.ToDouble(saNmeaParts[2], CultureInfo.InvariantCulture);
 				lattitude_ns = System.Convert.ToChar(saNmeaParts[3]);
 				
 				// Split the field at the decimal point: everything up to two characters before the
 				// point is whole degrees. Example: "3402.1234" gives 34 degrees and "02.1234"
 				// minutes, so latitude is 34 + 2.1234/60 = 34.035390. A field without a point
 				// makes IndexOf return -1, Substring throws, and the catch leaves error at 1.
-				latitudeDeg = System.Convert.ToDouble(saNmeaParts[2].Substring(0,saNmeaParts[2].IndexOf( '.' )-2));
+				latitudeDeg = System.Convert.ToDouble(saNmeaParts[2].Substring(0,saNmeaParts[2].IndexOf( '.' )-2), CultureInfo.InvariantCulture);
 				saNmeaParts[2] = saNmeaParts[2].Substring(saNmeaParts[2].IndexOf( '.' )-2);
-				latitudeDec = System.Convert.ToDouble(saNmeaParts[2]);
+				latitudeDec = System.Convert.ToDouble(saNmeaParts[2], CultureInfo.InvariantCulture);
 				latitude = latitudeDeg + (latitudeDec/60);
 				
 				// Account for negative latitudes
@@ -134,14 +135,14 @@ namespace ralroNor
 					latitudeRaw = -1 * latitudeRaw;
 				}
 				
-				longitudeRaw = System.Convert.ToDouble(saNmeaParts[4]);
+				longitudeRaw = System.Convert.ToDouble(saNmeaParts[4], CultureInfo.InvariantCulture);
 				longitude_ns = System.Convert.ToChar(saNmeaParts[5]);
 				
 				// Same split as for latitude, so a three-digit degree field such as "15312.5000"
 				// gives 153 degrees and 12.5 minutes.
-				longitudeDeg = System.Convert.ToDouble(saNmeaParts[4].Substring(0,saNmeaParts[4].IndexOf( '.' )-2));
+				longitudeDeg = System.Convert.ToDouble(saNmeaParts[4].Substring(0,saNmeaParts[4].IndexOf( '.' )-2), CultureInfo.InvariantCulture);
 				saNmeaParts[4] = saNmeaParts[4].Substring(saNmeaParts[4].IndexOf( '.' )-2);
-				longitudeDec = System.Convert.ToDouble(saNmeaParts[4]);
+				longitudeDec = System.Convert.ToDouble(saNmeaParts[4], CultureInfo.InvariantCulture);
 				longitude = longitudeDeg + (longitudeDec/60);
 				
 				// Account for negative longitudes
@@ -154,15 +155,15 @@ namespace ralroNor
 				
 				quality = System.Convert.ToInt16(saNmeaParts[6]);
 				no_of_sat = System.Convert.ToInt16(saNmeaParts[7]);
-				hdop = (float)System.Convert.ToDouble(saNmeaParts[8]);
-				meanSeaLevel = (float)System.Convert.ToDouble(saNmeaParts[9]);
+				hdop = (float)System.Convert.ToDouble(saNmeaParts[8], CultureInfo.InvariantCulture);
+				meanSeaLevel = (float)System.Convert.ToDouble(saNmeaParts[9], CultureInfo.InvariantCulture);
 				meanSeaLevelUnit = System.Convert.ToChar(saNmeaParts[10]);
 				
 				// Geoid separation may be missing from the record
 				
 				if (saNmeaParts[11] != "")
 				{
-					geoidSeparation = (float)System.Convert.ToDouble(saNmeaParts[11]);
+					geoidSeparation = (float)System.Convert.ToDouble(saNmeaParts[11], CultureInfo.InvariantCulture);
 					geoidSeparationUnit = System.Convert.ToChar(saNmeaParts[12]);
 				}
 				else

@@ -172,14 +172,13 @@ namespace ralroNor
             // the exception reaches the caller.
             antHgt = Convert.ToDouble(txtAntHgt);
 
-            // This scans filePath while the output goes to outptuDirectory, so a match is only
-            // found when the two directories are the same.
-            DirectoryInfo DI = new DirectoryInfo(filePath);
+            // Looks for the output file in outptuDirectory, where it is written.
+            DirectoryInfo DI = new DirectoryInfo(outptuDirectory);
             foreach (FileInfo file in DI.GetFiles("*.*"))
             {
                 // The output name is the input name up to its first dot, so "run.01.log" gives
                 // "run.csv".
-                if (file.FullName == (outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv"))
+                if (file.Name == getOutuptFileName(fileName) + ".csv")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -193,12 +192,14 @@ namespace ralroNor
                     }
                 }
             }
+            StreamReader reader = null;
+            StreamWriter writer = null, writerEvent = null;
             try
             {
-                StreamReader reader = new StreamReader(filePath + "\\" + fileName);
+                reader = new StreamReader(filePath + "\\" + fileName);
 
-                StreamWriter writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv");
-                StreamWriter writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv");
+                writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
 
                 lineNumber = 0;
                 // processHeader only clears this to ERROR_ID_NONE when it reaches the EOH line, so
@@ -209,14 +210,13 @@ namespace ralroNor
 
             if (errorID == ERROR_ID_NO_EOF)
             {
-                // Returning here leaves reader, writer and writerEvent open, and the output files
-                // keep what was written to them so far.
+                // The output files keep what was written to them so far; the finally below closes
+                // them.
                 summaryString = summaryString + "Cannot find EOF string in " + filePath + "\\" + fileName + "\r\n";
                 return summaryString;
             }
 
-            // processContentsWithoutAvg never changes errorID, so the ERROR_ID_CRITICAL check
-            // after it never matches as written.
+            // processContentsWithoutAvg sets ERROR_ID_CRITICAL when the content pass fails.
             errorID = ERROR_ID_CONTENT_ERROR;
             processContentsWithoutAvg(ref reader, ref writer, ref writerEvent, ref errorID, filePath + "\\" + fileName, fileEventType);
 
@@ -249,6 +249,12 @@ namespace ralroNor
             summaryString = summaryString + "error processing file " + filePath + "\\" + fileName + "in createMiraZoFile() \r\n";
             return summaryString;
             }
+            finally
+            {
+                if (reader != null) reader.Close();
+                if (writer != null) writer.Close();
+                if (writerEvent != null) writerEvent.Close();
+            }
 
             return summaryString;
         }
@@ -263,10 +269,10 @@ namespace ralroNor
         {
             antHgt = Convert.ToDouble(txtAntHgt);
 
-            DirectoryInfo DI = new DirectoryInfo(filePath);
+            DirectoryInfo DI = new DirectoryInfo(outptuDirectory);
             foreach (FileInfo file in DI.GetFiles("*.*"))
             {
-                if (file.FullName == (outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv"))
+                if (file.Name == getOutuptFileName(fileName) + "_Average.csv")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -280,16 +286,18 @@ namespace ralroNor
                     }
                 }
             }
+            StreamReader reader = null;
+            StreamWriter writer = null, writerEvent = null;
             try
             {
                 // averageData holds running sums and a count, and its summary is worked out from
                 // these after the pass.
                 averageData avgData = new averageData(antHgt);
 
-                StreamReader reader = new StreamReader(filePath + "\\" + fileName);
+                reader = new StreamReader(filePath + "\\" + fileName);
 
-                StreamWriter writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv");
-                StreamWriter writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv");
+                writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
           
                 lineNumber = 0;
                 errorID = ERROR_ID_NO_EOF;
@@ -344,6 +352,12 @@ namespace ralroNor
                 MessageBox.Show("Error processing file ");
                 summaryString = summaryString + "error processing file " + filePath + "\\" + fileName + "in createMiraZoFile() \r\n";
                 return summaryString;
+            }
+            finally
+            {
+                if (reader != null) reader.Close();
+                if (writer != null) writer.Close();
+                if (writerEvent != null) writerEvent.Close();
             }
 
             return summaryString;
@@ -405,9 +419,8 @@ namespace ralroNor
                         if (line.Contains("HF"))
                         {
                             lineSplit = line.Split(' ');
-                            // A line with only 3 or 4 fields passes this check but fails on
-                            // lineSplit[4]; the empty catch below absorbs that, and processHeader
-                            // then ends early with errorID still NO_EOF.
+                            // The velocity is field 4; a line with only 3 or 4 fields keeps the
+                            // one read before.
                             if (lineSplit.Length < 3)
                             {
                                 return;
@@ -415,7 +428,7 @@ namespace ralroNor
 
                             localDraftA = lineSplit[2];
                             esCntHF ++;
-                            localVelo = lineSplit[4];
+                            if (lineSplit.Length > 4) localVelo = lineSplit[4];
                         }
 
                         if (line.Contains("LF"))
@@ -429,7 +442,7 @@ namespace ralroNor
 
                             localDraftB = lineSplit[2];
                             esCntLF ++;
-                            localVelo = lineSplit[4];
+                            if (lineSplit.Length > 4) localVelo = lineSplit[4];
                         }
 
                     }
@@ -542,8 +555,6 @@ namespace ralroNor
             string[] inputTokens;
             ulong tokenCount = 0;
 
-            // This reader is never closed, so the file stays open until the garbage collector
-            // finalizes it.
             StreamReader reader = new StreamReader(fileNameTemp);
          
             try
@@ -587,7 +598,7 @@ namespace ralroNor
                             draftA = lineSplit[2];
                             localDraftA = draftA;
                             esCntHF ++;
-                            accvel = lineSplit[4];
+                            if (lineSplit.Length > 4) accvel = lineSplit[4];
                             localVelo = accvel;
                         }
 
@@ -603,7 +614,7 @@ namespace ralroNor
                             draftB = lineSplit[2];
                             localDraftB = draftB;
                             esCntLF ++;
-                            accvel = lineSplit[4];
+                            if (lineSplit.Length > 4) accvel = lineSplit[4];
                             localVelo = accvel;
                         }
 
@@ -620,10 +631,6 @@ namespace ralroNor
                         if (line.Contains("EXTERNAL") || line.Contains("OMNI"))
                         {
                             hasRTK = true;
-                        }
-                        else
-                        {                        
-                            hasRTK = false;
                         }
                     }
 
@@ -739,7 +746,10 @@ namespace ralroNor
             {
                 MessageBox.Show("Error processing file ");
             }
- 
+            finally
+            {
+                reader.Close();
+            }
 
         }
 
@@ -1105,6 +1115,7 @@ namespace ralroNor
                 MessageBox.Show("Error processing file ");
                 summaryString = summaryString + "error processing file in processContents() in line " + lineNumber.ToString()
                     + " in file " + fileName + "\r\n";
+                errorID = ERROR_ID_CRITICAL;
             }
 
         }
@@ -1270,6 +1281,7 @@ namespace ralroNor
                 MessageBox.Show("Error processing file ");
                 summaryString = summaryString + "error processing file in processContents() in line " + lineNumber.ToString()
                     + " in file " + fileName + "\r\n";
+                errorID = ERROR_ID_CRITICAL;
              
             }
 

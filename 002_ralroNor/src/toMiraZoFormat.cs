@@ -176,13 +176,11 @@ namespace ralroNor
             generateEnvelop = generateEnvelopeFile;
             antHgt = Convert.ToDouble(txtAntHgt);
 
-            DirectoryInfo directory = new DirectoryInfo(filePath);
+            DirectoryInfo directory = new DirectoryInfo(outputDirectory);
             foreach (FileInfo file in directory.GetFiles("*.*"))
             {
-                // Matches a ".raw" name in filePath against outputDirectory. The comparison is
-                // case-sensitive, while the file is created with ".RAW", so the prompt appears
-                // only when the full paths match exactly.
-                if (file.FullName == outputDirectory + "\\" + getOutuptFileName(fileName) + ".raw")
+                // Looks in outputDirectory for the ".RAW" file that this conversion writes.
+                if (file.Name == getOutuptFileName(fileName) + ".RAW")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -197,13 +195,15 @@ namespace ralroNor
 
             }
 
+            StreamReader readerA = null;
+            StreamWriter writerA = null;
             try
             {
-                StreamReader readerA = new StreamReader(filePath + "\\" + fileName);
+                readerA = new StreamReader(filePath + "\\" + fileName);
 
                 // Output is named from the input name up to its first '.'. Inputs that share that
                 // prefix write to the same file.
-                StreamWriter writerA = new StreamWriter(outputDirectory + "\\" + getOutuptFileName(fileName) + ".RAW"); ;
+                writerA = new StreamWriter(outputDirectory + "\\" + getOutuptFileName(fileName) + ".RAW"); ;
 
                 lineNumber = 0;
                 // processHeader sets errorID to NONE only when it reaches EOH, so a header without
@@ -272,6 +272,9 @@ namespace ralroNor
             {
                 MessageBox.Show("Error processing file ");
                 this.summaryString = this.summaryString + "error processing file " + filePath + "\\" + fileName + "in createMiraZoFile() \r\n";
+                if (readerA != null) readerA.Close();
+                if (writerA != null) writerA.Close();
+                if (cHypack != null) cHypack.closeFile();
                 return this.summaryString;
             }
             return this.summaryString;
@@ -578,6 +581,11 @@ namespace ralroNor
                                     lineNumber++;
                                     if (nextLine == null)
                                     {
+                                        // The last sample of the file is written alone.
+                                        if (fields[1] == "1") writer.WriteLine("EC2 1 " + time + " " + echo1ASCII + " 0");
+                                        else writer.WriteLine("EC2 1 " + time + " 0 " + echo2ASCII);
+                                        this.cHypack.processEnvelopStateMachine((long)Math.Round(Convert.ToDouble(time) * 1000.0), 1);
+                                        this.cHypack.processEnvelopStateMachine((long)Math.Round(Convert.ToDouble(time) * 1000.0), 2);
                                         break;  
                                     }
                                     
@@ -801,8 +809,10 @@ namespace ralroNor
             {
                 MessageBox.Show("Error processing file " + fileName);
                 this.summaryString = this.summaryString + "error processing file in processContents in file " + fileName + " line: " + lineNumber.ToString() + "\r\n";
+                errorID = ERROR_ID_CRITICAL;
                 return;
             }
+            errorID = ERROR_ID_NONE;
         }
 
         /// <summary>
@@ -838,8 +848,7 @@ namespace ralroNor
 
         /// <summary>
         /// The tests run in this order, and the first sentence type found anywhere in the string
-        /// wins. GRS is never returned, so GRS sentences fall to the unrecognised case and are
-        /// skipped before the switch.
+        /// wins.
         /// </summary>
         private int getNmeaStringID(string nmeaString)
         {
@@ -851,6 +860,7 @@ namespace ralroNor
             if (nmeaString.Contains("VTG")) return NMEA_VTG;
             if (nmeaString.Contains("HDT")) return NMEA_HDT;
             if (nmeaString.Contains("GSA")) return NMEA_GSA;
+            if (nmeaString.Contains("GRS")) return NMEA_GRS;
             return 0;
         }
 
@@ -899,9 +909,9 @@ namespace ralroNor
                             draftA = fields[2];
                             this.esCntHF++;
 
-                            // Needs at least five fields; a four-field DEV line throws, which
-                            // jumps to the catch and leaves the rest unread.
-                            accvel = fields[4];
+                            // The velocity is the fifth field; a shorter DEV line keeps the one
+                            // read before.
+                            if (fields.Length > 4) accvel = fields[4];
                         }
                         if (fields[1] == "2")
                         {
@@ -912,7 +922,7 @@ namespace ralroNor
                             }
                             draftB = fields[2];
                             this.esCntLF++;
-                            accvel = fields[4]; 
+                            if (fields.Length > 4) accvel = fields[4]; 
                         }
                         if (fields[1] == "4")
                         {
@@ -924,15 +934,10 @@ namespace ralroNor
                             hasTide = true;
                         }
 
-                        // Each DEV line overwrites hasRTK, so only the last DEV line in the header
-                        // decides it.
+                        // Any DEV line naming an external or OMNI receiver marks the file as RTK.
                         if (nextLine.Contains("EXTERNAL") || nextLine.Contains("OMNI"))
                         {
                             hasRTK = true;
-                        }
-                        else
-                        {
-                            hasRTK = false;
                         }
 
                     }

@@ -98,6 +98,18 @@ namespace ralroNor.Tests
                          Rows(dir, "SV240315_01_Event.csv"));
         }
 
+        /// <summary>A new row object has no time yet, so its first update writes no row.</summary>
+        [Fact]
+        public void TheFirstUpdateOfARowWritesNothing()
+        {
+            var stream = new MemoryStream();
+            var writer = new StreamWriter(stream);
+            new cprDataFields().updateLon("19:59:58.000", "6972711.785", writer);
+            new cprDataFieldsEvents().updateLon("19:59:58.000", "6972711.785", writer);
+            writer.Flush();
+            Assert.Equal(0, stream.Length);
+        }
+
         [Fact]
         public void TheAveragedObservationTimeCountsMinutesAcrossAnHour()
         {

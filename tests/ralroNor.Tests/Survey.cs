@@ -1,5 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
 
 namespace ralroNor.Tests
 {
@@ -42,6 +46,30 @@ namespace ralroNor.Tests
         public static string[] Read(string dir, string name)
         {
             return File.ReadAllLines(Path.Combine(dir, name));
+        }
+
+        /// <summary>
+        /// Runs the action and answers each message box that it shows with the box's last button
+        /// (OK, or Cancel); returns the boxes' texts in order.
+        /// </summary>
+        public static List<string> Answering(Action action)
+        {
+            var texts = new List<string>();
+            const BindingFlags flags = BindingFlags.Instance | BindingFlags.NonPublic;
+            using (var timer = new Timer { Interval = 50 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (Form box in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToArray())
+                    {
+                        texts.Add((string)box.GetType().GetField("msgbox_text", flags).GetValue(box));
+                        ((Button[])box.GetType().GetField("buttons", flags).GetValue(box)).Last(b => b != null).PerformClick();
+                    }
+                };
+                timer.Start();
+                action();
+            }
+            return texts;
         }
     }
 }
