@@ -26,7 +26,7 @@ Public Class GeodeticsTests
         Assert.Equal(expected.Northing, g.Northing, 3)
     End Sub
 
-    ''' <summary>A hundredth of a millisecond of arc past a whole degree has no whole minute.</summary>
+    ''' <summary>A ten-thousandth of a second of arc past a whole degree has no whole minute.</summary>
     <Fact>
     Public Sub DegreesAndMinutesAreWholePartsOfTheAngle()
         Dim g As Geodetics = Utm56()
