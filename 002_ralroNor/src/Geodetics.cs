@@ -75,8 +75,8 @@ namespace ralroNor
 		{
 			try
 			{
-				dA = 6378137.0;
-				dOneOnF = 298.257223563;
+				dA = constSettings.defWGS84_A;
+				dOneOnF = constSettings.defWGS84_OneOnF;
 				dLon0 = 153.0;
 				dLat0 = 0.0;
 				dCMScale = 0.9996;
@@ -218,11 +218,11 @@ namespace ralroNor
 				
 				double p, RN, approxLat;
 				
-				// The source ellipsoid is fixed here and does not come from dA and dOneOnF; only
+				// The source ellipsoid is fixed at WGS84 and does not come from dA and dOneOnF; only
 				// the inverse step below uses the configured ellipsoid.
-				f = 1/298.257223563;
+				f = 1/constSettings.defWGS84_OneOnF;
 				e2 = 2*f - f*f;
-				RN = 6378137/Math.Sqrt(1-e2*Math.Sin(dLatRads)*Math.Sin(dLatRads));
+				RN = constSettings.defWGS84_A/Math.Sqrt(1-e2*Math.Sin(dLatRads)*Math.Sin(dLatRads));
 				
 				sp = (RN + dHeight) * (Math.Cos(dLatRads) * Math.Cos(dLonRads));
 				sq = (RN + dHeight) * (Math.Cos(dLatRads) * Math.Sin(dLonRads));

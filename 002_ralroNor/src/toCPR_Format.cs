@@ -984,7 +984,7 @@ namespace ralroNor
                             strNMEA = strings[strIndex];
                             strNMEAID = getNmeaStringID(strNMEA);
 
-                            if (strNMEAID == 0)
+                            if (strNMEAID == NMEA_ERROR)
                             {
                                 continue;
                             }
@@ -1007,10 +1007,9 @@ namespace ralroNor
                                     dataFree.update_hgt(strings[2], (Math.Round(gga.meanSeaLevel - antHgt, 3)).ToString(), writer);
                                     dataFree.update_dif(strings[2], (gga.quality).ToString(), writer);
 
-                                    // A separation unit of 90 causes the separation to be left out
-                                    // of the row; which unit 90 stands for is decided inside
-                                    // ggaPARSE.
-                                    if (gga.geoidSeparationUnit != 90)
+                                    // ggaPARSE sets the separation unit to 'Z' when the sentence
+                                    // has no separation, which is then left out of the row.
+                                    if (gga.geoidSeparationUnit != 'Z')
                                     {
                                         dataFree.update_sep(strings[2], (gga.geoidSeparation).ToString(), writer);
                                     }
@@ -1048,7 +1047,7 @@ namespace ralroNor
                                     dataEventFree.update_hgt(strings[2], (Math.Round(gga.meanSeaLevel - antHgt, 3)).ToString(), writerEvent);
                                     dataEventFree.update_dif(strings[2], (gga.quality).ToString(), writerEvent);
 
-                                    if (gga.geoidSeparationUnit != 90)
+                                    if (gga.geoidSeparationUnit != 'Z')
                                     {
                                         dataEventFree.update_sep(strings[2], (gga.geoidSeparation).ToString(), writerEvent);
                                     }
@@ -1185,7 +1184,7 @@ namespace ralroNor
                             strNMEA = strings[strIndex];
                             strNMEAID = getNmeaStringID(strNMEA);
 
-                            if (strNMEAID == 0)
+                            if (strNMEAID == NMEA_ERROR)
                             {
                                 continue;
                             }
@@ -1209,18 +1208,18 @@ namespace ralroNor
                                     avgData.easting += gga.utmEasting;
                                     avgData.northing += gga.utmNorthing;
 
-                                    if (gga.geoidSeparationUnit != 90)
+                                    if (gga.geoidSeparationUnit != 'Z')
                                     {
                                         avgData.ggaSeparation += gga.geoidSeparation;
                                     }
 
                                         avgData.heightAvg += gga.meanSeaLevel;
 
-                                        if (gga.geoidSeparationUnit != 90)
+                                        if (gga.geoidSeparationUnit != 'Z')
                                         {
                                             // Ellipsoid height is separation plus mean-sea-level
                                             // height, for example 45.2 + 12.5 = 57.7; when the
-                                            // unit is 90 only the MSL height is added.
+                                            // unit is 'Z' only the MSL height is added.
                                             avgData.ellipsoidHeight += (gga.geoidSeparation + gga.meanSeaLevel);
                                         }
                                         else

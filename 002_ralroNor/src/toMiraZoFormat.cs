@@ -405,7 +405,7 @@ namespace ralroNor
 
                 // WGS-84 is named only when both values match exactly; any other ellipsoid is
                 // written as USER with its values.
-                if (this.dA == 6378137.000 && this.dOneOnF == 298.257223563)
+                if (this.dA == constSettings.defWGS84_A && this.dOneOnF == constSettings.defWGS84_OneOnF)
                 {
                     str = "ELL WGS-84";
                 }
@@ -716,9 +716,9 @@ namespace ralroNor
                                 if (j == -1) continue;
                                 nmeaDataA = fields[j];
                                 nmeaMessageID = getNmeaStringID(nmeaDataA);
-                                // A 0 result (NMEA_ERROR) means the sentence type is not one of
+                                // An NMEA_ERROR result means the sentence type is not one of
                                 // those tested, and the line is dropped without a summary entry.
-                                if (nmeaMessageID == 0) continue;
+                                if (nmeaMessageID == NMEA_ERROR) continue;
                                 switch (nmeaMessageID)
                                 {
                                     case NMEA_GGA:
@@ -861,7 +861,7 @@ namespace ralroNor
             if (nmeaString.Contains("HDT")) return NMEA_HDT;
             if (nmeaString.Contains("GSA")) return NMEA_GSA;
             if (nmeaString.Contains("GRS")) return NMEA_GRS;
-            return 0;
+            return NMEA_ERROR;
         }
 
         private string getOutuptFileName(string fileName)
