@@ -12,7 +12,7 @@ namespace ralroNor
 	{
 		// work space member vars
 		
-		private double eccentricity;
+		private double eccentricitySquared;
 		private double cmRadians;
 		private double semiMinorAxis;
 		private double flattening;
@@ -86,10 +86,9 @@ namespace ralroNor
 				this.flattening = (1/dOneOnF);
 				this.semiMinorAxis = dA * (1-flattening);
 				this.cmRadians = dLon0 * Math.PI / 180;
-				// Despite the name, this holds the first eccentricity squared, e^2 = 2f - f^2, and
-				// the series below use it as e^2. Example: f = 1/298.257223563 gives about
-				// 0.00669438.
-				this.eccentricity = 2*flattening - flattening*flattening;
+				// The first eccentricity squared, e^2 = 2f - f^2. Example: f = 1/298.257223563
+				// gives about 0.00669438.
+				this.eccentricitySquared = 2*flattening - flattening*flattening;
 			}
 			
 			catch
@@ -114,7 +113,7 @@ namespace ralroNor
 				this.flattening = (1/dOneOnF);
 				this.semiMinorAxis = dA * (1-flattening);
 				this.cmRadians = dLon0 * Math.PI / 180;
-				this.eccentricity = 2*flattening - flattening*flattening;
+				this.eccentricitySquared = 2*flattening - flattening*flattening;
 			}
 			
 			catch
@@ -137,10 +136,10 @@ namespace ralroNor
 			{
 				// Do hires conversion
 				
-				double A = 1 - (eccentricity/4) - (3*Math.Pow(eccentricity,2))/64 - (5*Math.Pow(eccentricity,3.0))/256;
-				double B = 3 * (eccentricity + Math.Pow(eccentricity,2)/4 + (15*Math.Pow(eccentricity,3))/128) / 8;
-				double C = 15 * (Math.Pow(eccentricity,2) + 3 * Math.Pow(eccentricity,3)/4) / 256;
-				double D = (35 * Math.Pow(eccentricity,3)) / 3072;
+				double A = 1 - (eccentricitySquared/4) - (3*Math.Pow(eccentricitySquared,2))/64 - (5*Math.Pow(eccentricitySquared,3.0))/256;
+				double B = 3 * (eccentricitySquared + Math.Pow(eccentricitySquared,2)/4 + (15*Math.Pow(eccentricitySquared,3))/128) / 8;
+				double C = 15 * (Math.Pow(eccentricitySquared,2) + 3 * Math.Pow(eccentricitySquared,3)/4) / 256;
+				double D = (35 * Math.Pow(eccentricitySquared,3)) / 3072;
 				
 				
 				// A longitude on the other side of +-180 degrees is turned by a full circle into
@@ -164,8 +163,8 @@ namespace ralroNor
 				// Longitude difference from the central meridian in radians; the power series
 				// below are accurate only while this stays small.
 				double uu = dLonRads - cmRadians;
-				double tt = dA*(1-eccentricity) / Math.Pow((1-eccentricity * Math.Pow(Math.Sin(dLatRads),2.0)) , 1.5);
-				double vv = dA / Math.Pow((1-eccentricity * Math.Pow(Math.Sin(dLatRads),2.0)) , 0.5);
+				double tt = dA*(1-eccentricitySquared) / Math.Pow((1-eccentricitySquared * Math.Pow(Math.Sin(dLatRads),2.0)) , 1.5);
+				double vv = dA / Math.Pow((1-eccentricitySquared * Math.Pow(Math.Sin(dLatRads),2.0)) , 0.5);
 				
 				double term1 = dA * A * dLatRads;
 				double term2 = -(dA * B * Math.Sin(2 * dLatRads));
@@ -266,14 +265,14 @@ namespace ralroNor
 				
 				// Closed-form inverse from cartesian coordinates back to geodetic; it uses the
 				// approximate latitude once instead of iterating.
-				approxLat = Math.Atan(z / e * (1- this.flattening + this.eccentricity*dA/n));
+				approxLat = Math.Atan(z / e * (1- this.flattening + this.eccentricitySquared*dA/n));
 				
 				dLonRads = Math.Atan2(y , x);
 				
-				p = z*(1 - this.flattening) + this.eccentricity * dA * 
+				p = z*(1 - this.flattening) + this.eccentricitySquared * dA * 
 						Math.Sin(approxLat) * Math.Sin(approxLat) * Math.Sin(approxLat);
 				
-				RN = (1 - this.flattening) * (e - this.eccentricity * dA * 
+				RN = (1 - this.flattening) * (e - this.eccentricitySquared * dA * 
 					Math.Cos(approxLat) * Math.Cos(approxLat) * Math.Cos(approxLat));
 				
 				dLatRads = Math.Atan((p) / (RN));
@@ -282,7 +281,7 @@ namespace ralroNor
 				dHeight = dHeight + z * Math.Sin(dLatRads);
 				// The height overwrites dHeight, so calling CalculateTransform a second time
 				// shifts the position again starting from the already transformed values.
-				dHeight = dHeight - dA* Math.Sqrt(1 - this.eccentricity * Math.Sin(dLatRads) * Math.Sin(dLatRads));
+				dHeight = dHeight - dA* Math.Sqrt(1 - this.eccentricitySquared * Math.Sin(dLatRads) * Math.Sin(dLatRads));
 				transHeight = dHeight;
 			}
 			
@@ -378,7 +377,7 @@ namespace ralroNor
 			}
 		}
 		
-		public double LatitideRadians  
+		public double LatitudeRadians  
 		{  
 			get {   
 				return dLatRads;   

@@ -385,9 +385,9 @@ namespace ralroNor {
         cydaRel.index = readEndian16(ref br);
         cydaRel.gateHi = readEndian32(ref br);
         cydaRel.gateLo = readEndian32(ref br);
-        cydaRel.scaleWdith = readEndian16(ref br);
+        cydaRel.scaleWidth = readEndian16(ref br);
         cydaRel.endOfScale = readEndian16(ref br);
-        mk3Data1.SW = cydaRel.scaleWdith;
+        mk3Data1.SW = cydaRel.scaleWidth;
         mk3Data1.EOS = cydaRel.endOfScale;
         cydaRel.dataValidity = br.ReadByte();
         cydaRel.spiDataLen = readEndian16(ref br);

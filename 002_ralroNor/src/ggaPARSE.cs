@@ -11,7 +11,7 @@ namespace ralroNor
 		
 		public double latitude;
 		public double longitude;
-		public char lattitude_ns;
+		public char latitude_ns;
 		public char longitude_ns;
 		public int quality;
 		public int no_of_sat;
@@ -116,7 +116,7 @@ namespace ralroNor
 				gpsTime = System.Convert.ToDouble(saNmeaParts[1], CultureInfo.InvariantCulture);
 				
 				latitudeRaw = System.Convert.ToDouble(saNmeaParts[2], CultureInfo.InvariantCulture);
-				lattitude_ns = System.Convert.ToChar(saNmeaParts[3]);
+				latitude_ns = System.Convert.ToChar(saNmeaParts[3]);
 				
 				// Split the field at the decimal point: everything up to two characters before the
 				// point is whole degrees. Example: "3402.1234" gives 34 degrees and "02.1234"
@@ -129,7 +129,7 @@ namespace ralroNor
 				
 				// Account for negative latitudes
 				
-				if (lattitude_ns == 'S')
+				if (latitude_ns == 'S')
 				{
 					latitude = -1 * latitude;
 					latitudeRaw = -1 * latitudeRaw;
@@ -186,7 +186,7 @@ namespace ralroNor
 				gs.LatitudeMinutes = (int)latitudeDec;
 				gs.LatitudeSeconds = (double)((latitudeDec - (int)latitudeDec) * 60);
 				
-				if (lattitude_ns == 'S')
+				if (latitude_ns == 'S')
 				{
 					gs.IsNorth = false;
 				}

@@ -26,7 +26,7 @@ namespace ralroNor
 		public UInt16 index;
 		public UInt32 gateHi;
 		public UInt32 gateLo;
-		public UInt16 scaleWdith;
+		public UInt16 scaleWidth;
 		public UInt16 endOfScale;
 		public Byte dataValidity;
 		public UInt16 spiDataLen;

@@ -165,20 +165,20 @@ namespace ralroNor
         /// Filter", &lt;name&gt;_Event.csv with fix-event rows; a status line is always appended to
         /// summaryString and returned.
         /// </summary>
-        public string createCPR_FileWithoutAVG(string fileName, string filePath, string outptuDirectory, ref int errorID,
+        public string createCPR_FileWithoutAVG(string fileName, string filePath, string outputDirectory, ref int errorID,
             string txtAntHgt, string fileEventType)
         {
             // Throws FormatException on non-numeric text; this happens before the try block, so
             // the exception reaches the caller.
             antHgt = Convert.ToDouble(txtAntHgt);
 
-            // Looks for the output file in outptuDirectory, where it is written.
-            DirectoryInfo DI = new DirectoryInfo(outptuDirectory);
+            // Looks for the output file in outputDirectory, where it is written.
+            DirectoryInfo DI = new DirectoryInfo(outputDirectory);
             foreach (FileInfo file in DI.GetFiles("*.*"))
             {
                 // The output name is the input name up to its first dot, so "run.01.log" gives
                 // "run.csv".
-                if (file.Name == getOutuptFileName(fileName) + ".csv")
+                if (file.Name == getOutputFileName(fileName) + ".csv")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -198,8 +198,8 @@ namespace ralroNor
             {
                 reader = new StreamReader(filePath + "\\" + fileName);
 
-                writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv");
-                writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                writer = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + ".csv");
+                writerEvent = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + "_Event.csv");
 
                 lineNumber = 0;
                 // processHeader only clears this to ERROR_ID_NONE when it reaches the EOH line, so
@@ -234,13 +234,13 @@ namespace ralroNor
             // only removed once the writers are closed.
             if (fileEventType == "NO Filter")
             {
-                File.Delete(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                File.Delete(outputDirectory + "\\" + getOutputFileName(fileName) + "_Event.csv");
             }
 
 
-            summaryString = summaryString + outptuDirectory + "\\" + getOutuptFileName(fileName) + ".csv created \r\n";
+            summaryString = summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + ".csv created \r\n";
             // Entries are comma-terminated, so two files give "a.csv,b.csv,".
-            fileNames += getOutuptFileName(fileName) + ".csv,"; 
+            fileNames += getOutputFileName(fileName) + ".csv,"; 
 
 
             }
@@ -264,15 +264,15 @@ namespace ralroNor
         /// raw GGA message; the event file is opened only to satisfy the shared header code and is
         /// always deleted.
         /// </summary>
-        public string createCPR_FileWithAVG(string fileName, string filePath, string outptuDirectory, ref int errorID,
+        public string createCPR_FileWithAVG(string fileName, string filePath, string outputDirectory, ref int errorID,
            string txtAntHgt, string fileEventType)
         {
             antHgt = Convert.ToDouble(txtAntHgt);
 
-            DirectoryInfo DI = new DirectoryInfo(outptuDirectory);
+            DirectoryInfo DI = new DirectoryInfo(outputDirectory);
             foreach (FileInfo file in DI.GetFiles("*.*"))
             {
-                if (file.Name == getOutuptFileName(fileName) + "_Average.csv")
+                if (file.Name == getOutputFileName(fileName) + "_Average.csv")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -296,8 +296,8 @@ namespace ralroNor
 
                 reader = new StreamReader(filePath + "\\" + fileName);
 
-                writer = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv");
-                writerEvent = new StreamWriter(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                writer = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + "_Average.csv");
+                writerEvent = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + "_Event.csv");
           
                 lineNumber = 0;
                 errorID = ERROR_ID_NO_EOF;
@@ -342,10 +342,10 @@ namespace ralroNor
                 writer.Close();
                 writerEvent.Close();
 
-                File.Delete(outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Event.csv");
+                File.Delete(outputDirectory + "\\" + getOutputFileName(fileName) + "_Event.csv");
     
-                summaryString = summaryString + outptuDirectory + "\\" + getOutuptFileName(fileName) + "_Average.csv created \r\n";
-                fileNames += getOutuptFileName(fileName) + "_Average.csv,"; 
+                summaryString = summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + "_Average.csv created \r\n";
+                fileNames += getOutputFileName(fileName) + "_Average.csv,"; 
             }
             catch (Exception ex)
             {
@@ -1022,7 +1022,7 @@ namespace ralroNor
                                     dataFree.updatelatDeg(strings[2], gga.gs.LatitudeDegrees.ToString(), writer);
                                     dataFree.updatelatMin(strings[2], gga.gs.LatitudeMinutes.ToString(), writer);
                                     dataFree.updatelatSec(strings[2], (Math.Round(gga.gs.LatitudeSeconds, 5)).ToString(), writer);
-                                    dataFree.updatelatNS(strings[2], gga.lattitude_ns.ToString(), writer);
+                                    dataFree.updatelatNS(strings[2], gga.latitude_ns.ToString(), writer);
 
                                     dataFree.updatelonDeg(strings[2], gga.gs.LongitudeDegrees.ToString(), writer);
                                     dataFree.updatelonMin(strings[2], gga.gs.LongitudeMinutes.ToString(), writer);
@@ -1058,7 +1058,7 @@ namespace ralroNor
                                     dataEventFree.updatelatDeg(strings[2], gga.gs.LatitudeDegrees.ToString(), writerEvent);
                                     dataEventFree.updatelatMin(strings[2], gga.gs.LatitudeMinutes.ToString(), writerEvent);
                                     dataEventFree.updatelatSec(strings[2], (Math.Round(gga.gs.LatitudeSeconds, 5)).ToString(), writerEvent);
-                                    dataEventFree.updatelatNS(strings[2], gga.lattitude_ns.ToString(), writerEvent);
+                                    dataEventFree.updatelatNS(strings[2], gga.latitude_ns.ToString(), writerEvent);
 
                                     dataEventFree.updatelonDeg(strings[2], gga.gs.LongitudeDegrees.ToString(), writerEvent);
                                     dataEventFree.updatelonMin(strings[2], gga.gs.LongitudeMinutes.ToString(), writerEvent);
@@ -1373,7 +1373,7 @@ namespace ralroNor
         /// Everything from the first dot on is dropped; a name that starts with a dot gives an
         /// empty base name.
         /// </summary>
-        private string getOutuptFileName(string fileName)
+        private string getOutputFileName(string fileName)
         {
             string[] split = fileName.Split('.');
 

@@ -180,7 +180,7 @@ namespace ralroNor
             foreach (FileInfo file in directory.GetFiles("*.*"))
             {
                 // Looks in outputDirectory for the ".RAW" file that this conversion writes.
-                if (file.Name == getOutuptFileName(fileName) + ".RAW")
+                if (file.Name == getOutputFileName(fileName) + ".RAW")
                 {
                     if (MessageBox.Show("File Name exists, do you want to overwrite", "File overwrite", MessageBoxButtons.OKCancel) != DialogResult.OK)
                     {
@@ -203,7 +203,7 @@ namespace ralroNor
 
                 // Output is named from the input name up to its first '.'. Inputs that share that
                 // prefix write to the same file.
-                writerA = new StreamWriter(outputDirectory + "\\" + getOutuptFileName(fileName) + ".RAW"); ;
+                writerA = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + ".RAW"); ;
 
                 lineNumber = 0;
                 // processHeader sets errorID to NONE only when it reaches EOH, so a header without
@@ -223,7 +223,7 @@ namespace ralroNor
 
                 // The envelope converter must be created after processHeader, because it needs the
                 // TSVersion read from VER.
-                cHypack = new convertEnvelopToHypacFormat(filePath, getOutuptFileName(fileName), outputDirectory, generateEnvelopeFile, this.TSVersion);
+                cHypack = new convertEnvelopToHypacFormat(filePath, getOutputFileName(fileName), outputDirectory, generateEnvelopeFile, this.TSVersion);
 
                 processContents(ref readerA, ref writerA, ref timeString, ref errorID, filePath + "\\" + fileName, isRTK);
 
@@ -232,14 +232,14 @@ namespace ralroNor
                 // Only a .bin that the envelope converter opened is named.
                 if (cHypack.binCreated)
                 {
-                    this.summaryString = this.summaryString + outputDirectory + "\\" + getOutuptFileName(fileName) + ".bin created \r\n";
+                    this.summaryString = this.summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + ".bin created \r\n";
                     if (this.fileNames == "")
                     {
-                        this.fileNames = this.fileNames + getOutuptFileName(fileName) + ".bin"; ;
+                        this.fileNames = this.fileNames + getOutputFileName(fileName) + ".bin"; ;
                     }
                     else
                     {
-                        this.fileNames = this.fileNames + "," + getOutuptFileName(fileName) + ".bin";
+                        this.fileNames = this.fileNames + "," + getOutputFileName(fileName) + ".bin";
                     }
                 }
 
@@ -258,14 +258,14 @@ namespace ralroNor
                 readerA.Close();
                 writerA.Close();
 
-                this.summaryString = this.summaryString + outputDirectory + "\\" + getOutuptFileName(fileName) + ".raw created \r\n";
+                this.summaryString = this.summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + ".raw created \r\n";
                 if (this.fileNames == "")
                 {
-                    this.fileNames = this.fileNames + getOutuptFileName(fileName) + ".raw"; ;
+                    this.fileNames = this.fileNames + getOutputFileName(fileName) + ".raw"; ;
                 }
                 else
                 {
-                    this.fileNames = this.fileNames + "," + getOutuptFileName(fileName) + ".raw";
+                    this.fileNames = this.fileNames + "," + getOutputFileName(fileName) + ".raw";
                 }
             }
             catch (Exception e)
@@ -864,7 +864,7 @@ namespace ralroNor
             return NMEA_ERROR;
         }
 
-        private string getOutuptFileName(string fileName)
+        private string getOutputFileName(string fileName)
         {
             /**
              * this separates the given filename by using '.' as the delimiter

@@ -44,7 +44,7 @@ namespace ralroNor.Tests
         public void TheTransformedHeightIsKept()
         {
             Geodetics g = Utm56();
-            g.LatitideRadians = Radians(-27.5);
+            g.LatitudeRadians = Radians(-27.5);
             g.LongitudeRadians = Radians(153.5);
             g.EllipsoidHeight = 40;
             g.CalculateTransform();
@@ -57,7 +57,7 @@ namespace ralroNor.Tests
         {
             Geodetics g = Utm56(), expected = Utm56();
             g.IsEast = expected.IsEast = true;
-            g.LatitideRadians = expected.LatitideRadians = Radians(-27.5);
+            g.LatitudeRadians = expected.LatitudeRadians = Radians(-27.5);
             g.LongitudeRadians = Radians(-206.5);
             expected.LongitudeRadians = Radians(153.5);
             g.CalculateGrid();
