@@ -319,7 +319,7 @@ namespace ralroNor
 			{
 				// Example: 34 degrees, 2 minutes and 7.404 seconds gives 34 + 0.033333 + 0.0020567
 				// = 34.035390 degrees.
-				double d1 = (double)(iLatDegs + (double)(iLatMins/60.0) + (dLatSecs/3600.0));	// calc decimal deg.
+				double d1 = iLatDegs + (iLatMins/60.0) + (dLatSecs/3600.0);	// calc decimal deg.
 				dLatRads = (d1 / 180.0) * Math.PI;	// convert to radians
 				
 				if (bIsNorth == true) 
@@ -338,7 +338,7 @@ namespace ralroNor
 		{
 			try
 			{
-				double d1 = (double)(iLonDegs + (double)(iLonMins/60.0) + (dLonSecs/3600.0));	// calc decimal deg.
+				double d1 = iLonDegs + (iLonMins/60.0) + (dLonSecs/3600.0);	// calc decimal deg.
 				dLonRads = (d1 / 180.0) * Math.PI;	// convert to radians
 				
 				if (bIsEast == true) 

@@ -103,8 +103,7 @@ namespace ralroNor
 			
 			try
 			{
-				string sNmeaString = nmeaString;
-				string[] saNmeaParts = sNmeaString.Split(new Char [] {','});
+				string[] saNmeaParts = nmeaString.Split(new Char [] {','});
 				
 				// Only sentences that split into exactly 15 comma-separated parts are accepted;
 				// any other count returns with error still 1.
@@ -184,7 +183,7 @@ namespace ralroNor
 				// seconds. Example: 2.1234 minutes gives 2 minutes and 0.1234 * 60 = 7.404
 				// seconds.
 				gs.LatitudeMinutes = (int)latitudeDec;
-				gs.LatitudeSeconds = (double)((latitudeDec - (int)latitudeDec) * 60);
+				gs.LatitudeSeconds = (latitudeDec - (int)latitudeDec) * 60;
 				
 				if (latitude_ns == 'S')
 				{
@@ -201,7 +200,7 @@ namespace ralroNor
 				
 				gs.LongitudeDegrees = (int)longitudeDeg;
 				gs.LongitudeMinutes = (int)longitudeDec;
-				gs.LongitudeSeconds = (double)((longitudeDec - (int)longitudeDec) * 60);
+				gs.LongitudeSeconds = (longitudeDec - (int)longitudeDec) * 60;
 				
 				if (longitude_ns == 'W')
 				{
@@ -238,8 +237,7 @@ namespace ralroNor
 		
 		public void gstPARSEe(string nmeaString)
 		{
-			string sNmeaString = nmeaString;
-			string[] saNmeaParts = sNmeaString.Split(new Char [] {','});
+			string[] saNmeaParts = nmeaString.Split(new Char [] {','});
 			
 			// At least 9 parts are needed so that indexes 6 to 8 exist; shorter sentences return
 			// and leave gstValid and the previous values unchanged.

@@ -100,7 +100,6 @@ namespace ralroNor
         {
             fileNames = "";
             summaryString = "";
-            summaryString = "";
             antHgt = 0;
         }
 
@@ -113,8 +112,7 @@ namespace ralroNor
         {
             try
             {
-                DateTime dt = new DateTime();
-                dt = DateTime.Now;
+                DateTime dt = DateTime.Now;
                 // Month and day are not zero-padded, so 5 March 2024 gives Summary_2024_3_5.txt.
                 summaryFileName = outputDirectory + "\\Summary_" +
                                     dt.Year.ToString() + "_" +
@@ -1388,7 +1386,7 @@ namespace ralroNor
         private UInt16 readEndian16(ref BinaryReader br)
         {
             UInt32 temp;
-            temp = (UInt32)(((UInt32)br.ReadByte() << 8) | br.ReadByte());
+            temp = ((UInt32)br.ReadByte() << 8) | br.ReadByte();
             return ((UInt16)temp);
         }
 
@@ -1399,13 +1397,13 @@ namespace ralroNor
         {
             UInt32 temp;
 
-            temp = (UInt32)br.ReadByte();
+            temp = br.ReadByte();
             temp <<= 8;
-            temp |= (UInt32)br.ReadByte();
+            temp |= br.ReadByte();
             temp <<= 8;
-            temp |= (UInt32)br.ReadByte();
+            temp |= br.ReadByte();
             temp <<= 8;
-            temp |= (UInt32)br.ReadByte();
+            temp |= br.ReadByte();
             return (temp);
         }
 

@@ -105,8 +105,7 @@ namespace ralroNor
             try
             {
 
-                DateTime t = new System.DateTime();
-                t = System.DateTime.Now;
+                DateTime t = System.DateTime.Now;
                 // The summary name holds only the date, so later runs on the same day overwrite
                 // it.
                 this.summaryFileName = outputDirectory + "\\Summary_" + t.Year.ToString() + "_" + t.Month.ToString() + "_" + t.Day.ToString() + ".txt";
@@ -147,7 +146,7 @@ namespace ralroNor
                 string fName = "";
                 int index;
                 StreamWriter outfile;
-                string[] names = this.fileNames.Split(','); ;
+                string[] names = this.fileNames.Split(',');
                 foreach (string s in names)
                 {
                     index = s.IndexOf(".raw");
@@ -203,7 +202,7 @@ namespace ralroNor
 
                 // Output is named from the input name up to its first '.'. Inputs that share that
                 // prefix write to the same file.
-                writerA = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + ".RAW"); ;
+                writerA = new StreamWriter(outputDirectory + "\\" + getOutputFileName(fileName) + ".RAW");
 
                 lineNumber = 0;
                 // processHeader sets errorID to NONE only when it reaches EOH, so a header without
@@ -235,7 +234,7 @@ namespace ralroNor
                     this.summaryString = this.summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + ".bin created \r\n";
                     if (this.fileNames == "")
                     {
-                        this.fileNames = this.fileNames + getOutputFileName(fileName) + ".bin"; ;
+                        this.fileNames = this.fileNames + getOutputFileName(fileName) + ".bin";
                     }
                     else
                     {
@@ -261,7 +260,7 @@ namespace ralroNor
                 this.summaryString = this.summaryString + outputDirectory + "\\" + getOutputFileName(fileName) + ".raw created \r\n";
                 if (this.fileNames == "")
                 {
-                    this.fileNames = this.fileNames + getOutputFileName(fileName) + ".raw"; ;
+                    this.fileNames = this.fileNames + getOutputFileName(fileName) + ".raw";
                 }
                 else
                 {
@@ -442,8 +441,7 @@ namespace ralroNor
                 }
                 else
                 {
-                    double tmp = -this.antHgt;
-                    str = str + tmp.ToString("F6");
+                    str = str + (-this.antHgt).ToString("F6");
                 }
                 str = str + " 0.000000 0.000000 0.000000 0.000000";
                 writer.WriteLine(str);
