@@ -2,11 +2,9 @@ Imports System.IO
 Imports System.Security.Permissions
 Imports System.IO.Ports
 Imports Microsoft.Win32
-Imports CeeUtils
-Imports CydaRelDef
 
 Imports ralroNor
-Imports CYDAREL.Log
+Imports CydaRel.Log
 
 
 Partial Public Class ceeMain

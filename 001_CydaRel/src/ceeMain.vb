@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports Utilities
 Imports ralroNor
 
 Partial Public Class ceeMain
