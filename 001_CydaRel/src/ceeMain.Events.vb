@@ -418,7 +418,7 @@ Partial Public Class ceeMain
     ''' Fires both for the radio that becomes unchecked and for the one that becomes checked. Either
     ''' way a device is chosen, so Next is enabled.
     ''' </summary>
-    Private Sub RadioButtonCeeScpoe_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButtonEvlatec.CheckedChanged, RadioButtonCeeScpoe.CheckedChanged
+    Private Sub RadioButtonCeeScope_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButtonEvlatec.CheckedChanged, RadioButtonCeeScope.CheckedChanged
         btnNext.Enabled = True
 
     End Sub

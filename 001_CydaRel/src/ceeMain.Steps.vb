@@ -86,7 +86,7 @@ Partial Public Class ceeMain
                 gbFileInfo.Text = lvSelected.Items(i).Text
                 currentFile = lvSelected.Items(i).Text
                 processUtils = New FileUtils(currentFile, txtDirectoryStep1.Text)
-                If RadioButtonCeeScpoe.Checked Then
+                If RadioButtonCeeScope.Checked Then
                     Dim converter As New ralroNor.toMiraZoFormat
                     With fd
                         converter.processHeaderOnlyForFillingForms(txtDirectoryStep1.Text & "\" & currentFile, .accvel, .draftA, .draftB, .echosounders, .filedate, .hasheave, .hasRTK, .hasTide, lon.degrees, lon.isEast, lon.minutes, lon.seconds, lat.degrees, lat.isNorth, lat.minutes, lat.seconds)
@@ -107,7 +107,7 @@ Partial Public Class ceeMain
             Next i
             With fd
                 txtFileDate.Text = .filedate
-                If RadioButtonCeeScpoe.Checked Then
+                If RadioButtonCeeScope.Checked Then
                     txtDataPnts.Text = "N/A"
                 Else
                     txtDataPnts.Text = .datapoints

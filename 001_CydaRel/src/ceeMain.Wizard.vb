@@ -66,7 +66,7 @@ Partial Public Class ceeMain
 
         Select Case i
             Case 0  'Initial Tab  [evlaTec RAW DATA EXTRACTOR KIT vs. FULL CEE SCOPE SYTEM]
-                If Me.RadioButtonCeeScpoe.Checked Then
+                If Me.RadioButtonCeeScope.Checked Then
                     Me.lblMask.Text = "Step 2: Choose which files you wish to process"
                     Me.lblNote.Text = ""
                     lvAvailable.Items.Clear()
@@ -117,7 +117,7 @@ Partial Public Class ceeMain
             Case 4 'step4()
 
                 cmbOutputFormat.Items.Clear()
-                If Me.RadioButtonCeeScpoe.Checked Then
+                If Me.RadioButtonCeeScope.Checked Then
                     ' The two format lists differ only in their first entry. "HYPACK" is at 1 and
                     ' "HYPACK RTK" is at 2 in both, and the index tests in fillSettingsStruct and
                     ' processSelectedData rely on that. Keep this layout if formats are added.
@@ -131,7 +131,7 @@ Partial Public Class ceeMain
                 End If
                 ' Select the first format so that processInit, called below, sees a defined index.
                 Me.cmbOutputFormat.SelectedIndex = 0
-                If RadioButtonCeeScpoe.Checked = True Then              'for CEE Scope set raw format off
+                If RadioButtonCeeScope.Checked = True Then              'for CEE Scope set raw format off
                     Me.cbJulianDate.Visible = False
                 Else
                     Me.cbJulianDate.Visible = True
@@ -203,7 +203,7 @@ Partial Public Class ceeMain
                 Me.lblNote.Text = ""
                 Me.gbFileInfo.Visible = False
             Case 3 'step1()
-                If Me.RadioButtonCeeScpoe.Checked Then
+                If Me.RadioButtonCeeScope.Checked Then
                     Me.lblMask.Text = ""
                     Me.lblNote.Text = ""
                     Me.btnNext.Text = "Next  >>"
@@ -212,7 +212,7 @@ Partial Public Class ceeMain
                     ' tab 0. Both mode buttons are cleared and Next is disabled, so a mode must be
                     ' chosen again.
                     i = i - 2
-                    Me.RadioButtonCeeScpoe.Checked = False
+                    Me.RadioButtonCeeScope.Checked = False
                     Me.RadioButtonEvlatec.Checked = False
                     Me.btnNext.Enabled = False
                 Else
@@ -232,7 +232,7 @@ Partial Public Class ceeMain
                 Me.lblNote.Text = ""
                 Me.btnNext.Text = "Next  >>"
                 Me.btnBack.Visible = False
-                Me.RadioButtonCeeScpoe.Checked = False
+                Me.RadioButtonCeeScope.Checked = False
                 Me.RadioButtonEvlatec.Checked = False
                 Me.btnNext.Enabled = False
         End Select
@@ -752,7 +752,7 @@ Partial Public Class ceeMain
     End Sub
 
     Private Sub updateNoOfAvailable(ByVal count As Integer)
-        If Me.RadioButtonCeeScpoe.Checked Then
+        If Me.RadioButtonCeeScope.Checked Then
             Me.lblNoOfAvailable.Text = count & " .csc files available"
         Else
             Me.lblNoOfAvailable.Text = count & " .cee files available"
@@ -760,7 +760,7 @@ Partial Public Class ceeMain
     End Sub
 
     Private Sub updateNoOfSelected(ByVal count As Integer)
-        If Me.RadioButtonCeeScpoe.Checked Then
+        If Me.RadioButtonCeeScope.Checked Then
             Me.lblSelected.Text = count & " .csc files selected"
         Else
             Me.lblSelected.Text = count & " .cee files selected"

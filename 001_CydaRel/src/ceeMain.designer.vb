@@ -26,7 +26,7 @@ Partial Class ceeMain
     Friend WithEvents HeightFilterDepthCtrl As System.Windows.Forms.NumericUpDown
     Friend WithEvents udUtcOffset As System.Windows.Forms.NumericUpDown
     Friend WithEvents sePortCtrl As System.IO.Ports.SerialPort
-    Friend WithEvents RadioButtonCeeScpoe As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonCeeScope As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButtonEvlatec As System.Windows.Forms.RadioButton
     Friend WithEvents CheckBoxEnEnvelop As System.Windows.Forms.CheckBox
     Friend WithEvents lblNote As System.Windows.Forms.Label

@@ -17,7 +17,7 @@ Partial Public Class ceeMain
         Me.lblMask = New System.Windows.Forms.Label
         Me.tcMain = New System.Windows.Forms.TabControl
         Me.tpInit = New System.Windows.Forms.TabPage
-        Me.RadioButtonCeeScpoe = New System.Windows.Forms.RadioButton
+        Me.RadioButtonCeeScope = New System.Windows.Forms.RadioButton
         Me.RadioButtonEvlatec = New System.Windows.Forms.RadioButton
         Me.lblDebug = New System.Windows.Forms.Label
         Me.linkWebsite = New System.Windows.Forms.LinkLabel
@@ -230,7 +230,7 @@ Partial Public Class ceeMain
         'tpInit
         '
         Me.tpInit.BackColor = System.Drawing.SystemColors.Control
-        Me.tpInit.Controls.Add(Me.RadioButtonCeeScpoe)
+        Me.tpInit.Controls.Add(Me.RadioButtonCeeScope)
         Me.tpInit.Controls.Add(Me.RadioButtonEvlatec)
         Me.tpInit.Controls.Add(Me.lblDebug)
         Me.tpInit.Controls.Add(Me.linkWebsite)
@@ -243,16 +243,16 @@ Partial Public Class ceeMain
         Me.tpInit.Tag = "0"
         Me.tpInit.Text = "Init"
         '
-        'RadioButtonCeeScpoe
+        'RadioButtonCeeScope
         '
-        Me.RadioButtonCeeScpoe.AutoSize = True
-        Me.RadioButtonCeeScpoe.Location = New System.Drawing.Point(133, 287)
-        Me.RadioButtonCeeScpoe.Name = "RadioButtonCeeScpoe"
-        Me.RadioButtonCeeScpoe.Size = New System.Drawing.Size(147, 17)
-        Me.RadioButtonCeeScpoe.TabIndex = 2
-        Me.RadioButtonCeeScpoe.TabStop = True
-        Me.RadioButtonCeeScpoe.Text = "MIRAZO / SYTAVEL ECHO"
-        Me.RadioButtonCeeScpoe.UseVisualStyleBackColor = True
+        Me.RadioButtonCeeScope.AutoSize = True
+        Me.RadioButtonCeeScope.Location = New System.Drawing.Point(133, 287)
+        Me.RadioButtonCeeScope.Name = "RadioButtonCeeScope"
+        Me.RadioButtonCeeScope.Size = New System.Drawing.Size(147, 17)
+        Me.RadioButtonCeeScope.TabIndex = 2
+        Me.RadioButtonCeeScope.TabStop = True
+        Me.RadioButtonCeeScope.Text = "MIRAZO / SYTAVEL ECHO"
+        Me.RadioButtonCeeScope.UseVisualStyleBackColor = True
         '
         'RadioButtonEvlatec
         '

@@ -9,7 +9,7 @@ Public Class StartTests
         Try
             frm.Show()
             Assert.Equal("EVLATEC Pro", frm.RadioButtonEvlatec.Text)
-            Assert.Equal("MIRAZO / SYTAVEL ECHO", frm.RadioButtonCeeScpoe.Text)
+            Assert.Equal("MIRAZO / SYTAVEL ECHO", frm.RadioButtonCeeScope.Text)
             Assert.False(frm.btnNext.Enabled)
             Dim formats As New List(Of String)
             For Each item As Object In frm.cmbOutputFormat.Items
