@@ -1,7 +1,7 @@
 Public Class Geodetics
 
     'spheroidal variables
-    Private eccentricity As Double      'eccentricity
+    Private eccentricitySquared As Double 'eccentricity squared
     Private cmRadians As Double         'central meridian in radians
     Private semiMinorAxis As Double     'semi-minor axis
     Private flattening As Double        'flattening
@@ -83,10 +83,9 @@ Public Class Geodetics
             ' below never reports it and every derived value is non-finite.
             semiMinorAxis = dA * (1 - flattening)
             cmRadians = dLon0 * Math.PI / 180
-            ' Despite its name, this field holds the eccentricity squared (2f − f²), not e, and
-            ' every formula below uses it as e². Example: 1/f = 298.257223563 gives about
+            ' The eccentricity squared, 2f − f². Example: 1/f = 298.257223563 gives about
             ' 0.00669438.
-            eccentricity = (2 * flattening) - (flattening * flattening)
+            eccentricitySquared = (2 * flattening) - (flattening * flattening)
 
         Catch ex As Exception
             MsgBox("Error creating Geodetics object.", MsgBoxStyle.Exclamation)
@@ -118,7 +117,7 @@ Public Class Geodetics
             flattening = 1 / dOneOnF
             semiMinorAxis = dA * (1 - flattening)
             cmRadians = cmeridian / 180 * Math.PI
-            eccentricity = (2 * flattening) - (flattening * flattening)
+            eccentricitySquared = (2 * flattening) - (flattening * flattening)
 
         Catch ex As Exception
             MsgBox("Error creating Geodetics object.", MsgBoxStyle.Exclamation)
@@ -144,12 +143,12 @@ Public Class Geodetics
         Try
             'declare constants
             Dim A0, A2, A4, A6 As Double        'coefficients of power series used in grid calcs
-            ' Series coefficients for the meridian arc in powers of e² (the eccentricity field).
+            ' Series coefficients for the meridian arc in powers of e² (eccentricitySquared).
             ' With e² ≈ 0.00669438, A0 ≈ 0.99832.
-            A0 = 1 - (eccentricity / 4) - ((3 * eccentricity ^ 2) / 64) - ((5 * eccentricity ^ 3) / 256)
-            A2 = 3 * (eccentricity + eccentricity ^ 2 / 4 + 15 * eccentricity ^ 3 / 128) / 8
-            A4 = 15 * (eccentricity ^ 2 + 3 * eccentricity ^ 3 / 4) / 256
-            A6 = 35 * eccentricity ^ 3 / 3072
+            A0 = 1 - (eccentricitySquared / 4) - ((3 * eccentricitySquared ^ 2) / 64) - ((5 * eccentricitySquared ^ 3) / 256)
+            A2 = 3 * (eccentricitySquared + eccentricitySquared ^ 2 / 4 + 15 * eccentricitySquared ^ 3 / 128) / 8
+            A4 = 15 * (eccentricitySquared ^ 2 + 3 * eccentricitySquared ^ 3 / 4) / 256
+            A6 = 35 * eccentricitySquared ^ 3 / 3072
 
             ' A minus sign on any of the three parts makes the whole value negative, and the
             ' magnitudes are summed, so the sign may sit on the minutes when degrees are zero.
@@ -175,8 +174,8 @@ Public Class Geodetics
             Dim rho, nu As Double
             ' rho and nu are the meridian and prime-vertical radii of curvature at this latitude,
             ' in metres; their ratio nu/rho recurs in the higher-order terms.
-            rho = (dA * (1 - eccentricity)) / (1 - eccentricity * (Math.Sin(nLat) ^ 2)) ^ 1.5
-            nu = dA / (1 - eccentricity * (Math.Sin(nLat) ^ 2)) ^ 0.5
+            rho = (dA * (1 - eccentricitySquared)) / (1 - eccentricitySquared * (Math.Sin(nLat) ^ 2)) ^ 1.5
+            nu = dA / (1 - eccentricitySquared * (Math.Sin(nLat) ^ 2)) ^ 0.5
             ' M1 to M4 are in metres because dA is, and M5 is the meridian distance from the
             ' equator to the latitude.
             M1 = dA * A0 * nLat                  'equatorial ellipse other terms
@@ -199,9 +198,7 @@ Public Class Geodetics
             east4 = nu * (dLonLessLon0 ^ 7) * (Math.Cos(nLat) ^ 7) * (61 - (479 * (Math.Tan(nLat) ^ 2)) + (179 * (Math.Tan(nLat) ^ 4)) - (Math.Tan(nLat) ^ 6)) / 5040
             ' Easting is zero on the central meridian before dFalseE is added, so points west of
             ' it fall below the false easting.
-            Dim actualEasting = dCMScale * (east1 + east2 + east3 + east4) + dFalseE
-
-            Me.hiresEasting = actualEasting
+            Me.hiresEasting = dCMScale * (east1 + east2 + east3 + east4) + dFalseE
 
         Catch ex As Exception
             MsgBox("Error calculating hi-resolution grid.", MsgBoxStyle.Exclamation)
@@ -218,10 +215,10 @@ Public Class Geodetics
         Try
             'declare constants
             Dim A0, A2, A4, A6 As Double        'coefficients of power series used in grid calcs
-            A0 = 1 - (eccentricity / 4) - ((3 * eccentricity ^ 2) / 64) - ((5 * eccentricity ^ 3) / 256)
-            A2 = 3 * (eccentricity + eccentricity ^ 2 / 4 + 15 * eccentricity ^ 3 / 128) / 8
-            A4 = 15 * (eccentricity ^ 2 + 3 * eccentricity ^ 3 / 4) / 256
-            A6 = 35 * eccentricity ^ 3 / 3072
+            A0 = 1 - (eccentricitySquared / 4) - ((3 * eccentricitySquared ^ 2) / 64) - ((5 * eccentricitySquared ^ 3) / 256)
+            A2 = 3 * (eccentricitySquared + eccentricitySquared ^ 2 / 4 + 15 * eccentricitySquared ^ 3 / 128) / 8
+            A4 = 15 * (eccentricitySquared ^ 2 + 3 * eccentricitySquared ^ 3 / 4) / 256
+            A6 = 35 * eccentricitySquared ^ 3 / 3072
 
             ' A longitude on the other side of ±180° is turned by a full circle into the
             ' hemisphere that IsEast names, which keeps the meridian.
@@ -242,8 +239,8 @@ Public Class Geodetics
             Dim east1, east2, east3, east4 As Double    'terms in easting calculation
 
             Dim rho, nu As Double
-            rho = (dA * (1 - eccentricity)) / (1 - eccentricity * (Math.Sin(dLatRads) ^ 2)) ^ 1.5
-            nu = dA / (1 - eccentricity * (Math.Sin(dLatRads) ^ 2)) ^ 0.5
+            rho = (dA * (1 - eccentricitySquared)) / (1 - eccentricitySquared * (Math.Sin(dLatRads) ^ 2)) ^ 1.5
+            nu = dA / (1 - eccentricitySquared * (Math.Sin(dLatRads) ^ 2)) ^ 0.5
             M1 = dA * A0 * dLatRads                  'equatorial ellipse other terms
             M2 = (-1 * dA) * A2 * Math.Sin(2 * dLatRads)
             M3 = dA * A4 * Math.Sin(4 * dLatRads)
@@ -260,9 +257,7 @@ Public Class Geodetics
             east2 = nu * (dLonLessLon0 ^ 3) * (Math.Cos(dLatRads) ^ 3) * ((nu / rho) - (Math.Tan(dLatRads) ^ 2)) / 6
             east3 = nu * (dLonLessLon0 ^ 5) * (Math.Cos(dLatRads) ^ 5) * ((4 * (nu / rho) ^ 3) * (1 - (6 * (Math.Tan(dLatRads) ^ 2))) + ((nu / rho) ^ 2) * (1 + (8 * (Math.Tan(dLatRads) ^ 2))) - ((nu / rho) * (2 * (Math.Tan(dLatRads) ^ 2))) + (Math.Tan(dLatRads) ^ 4)) / 120
             east4 = nu * (dLonLessLon0 ^ 7) * (Math.Cos(dLatRads) ^ 7) * (61 - (479 * (Math.Tan(dLatRads) ^ 2)) + (179 * (Math.Tan(dLatRads) ^ 4)) - (Math.Tan(dLatRads) ^ 6)) / 5040
-            Dim actualEasting = dCMScale * (east1 + east2 + east3 + east4) + dFalseE
-
-            Me.hiresEasting = actualEasting
+            Me.hiresEasting = dCMScale * (east1 + east2 + east3 + east4) + dFalseE
 
         Catch ex As Exception
             MsgBox("Error calculating hi-resolution grid.", MsgBoxStyle.Exclamation)
@@ -275,7 +270,7 @@ Public Class Geodetics
     ''' setTransformValues and writes the result back into those same fields, so a second call
     ''' applies the shift again. The input is taken to Cartesian coordinates with fixed GRS80
     ''' constants, but the result is read back on this object's spheroid (dA, flattening,
-    ''' eccentricity).
+    ''' eccentricitySquared).
     ''' </summary>
     Public Sub CalculateTransform()
         'calculate transformations according to a Helmert transformation
@@ -284,7 +279,7 @@ Public Class Geodetics
         Dim c As Double
         Dim nu As Double
         Dim dA1 As Double = 6378137         'semi-major axis for GRS80
-        Dim f, f1 As Double                 'flattening value
+        Dim e2, f1 As Double                'eccentricity squared and flattening
         Dim oof1 As Double = 298.25722      '1 on f, flattening for GRS80
         Dim dN As Double                    'intermediate term
 
@@ -292,13 +287,12 @@ Public Class Geodetics
             'calculate Cartesian vectors
             Dim s As Double = 1 + (xyzScale / 1000000)  'scale corrector
             f1 = 1 / oof1
-            ' f holds the GRS80 eccentricity squared, about 0.00669438, not the flattening; c
-            ' needs (1 − e²)·nu.
-            f = 2 * f1 - f1 * f1		        'flattening
-            nu = dA1 / Math.Sqrt(1 - f * Math.Sin(Me.dLatRads) * Math.Sin(Me.dLatRads))
+            ' The GRS80 eccentricity squared, about 0.00669438; c needs (1 − e²)·nu.
+            e2 = 2 * f1 - f1 * f1
+            nu = dA1 / Math.Sqrt(1 - e2 * Math.Sin(Me.dLatRads) * Math.Sin(Me.dLatRads))
             a = (nu + dHeight) * (Math.Cos(dLatRads) * Math.Cos(dLonRads))
             b = (nu + dHeight) * (Math.Cos(dLatRads) * Math.Sin(dLonRads))
-            c = (((1 - f) * nu) + dHeight) * Math.Sin(dLatRads)
+            c = (((1 - e2) * nu) + dHeight) * Math.Sin(dLatRads)
 
             'convert rotation parameters to radians
             Dim rxRads As Double = (rX / 3600) / 180 * Math.PI
@@ -342,19 +336,19 @@ Public Class Geodetics
             q = System.Math.Sqrt(p * p + c2 * c2)
             ' First latitude estimate from the parametric relation; the lines below refine it
             ' once, with no further iteration.
-            Dim lat As Double = Math.Atan(((c2 / p) * (1 - flattening + ((eccentricity * dA) / q))))
+            Dim lat As Double = Math.Atan(((c2 / p) * (1 - flattening + ((eccentricitySquared * dA) / q))))
             ' Atan2 keeps the full longitude range (−π, π], where Atan of b2/a2 alone would fold
             ' east and west together.
             dLonRads = Math.Atan2(b2, a2)
 
-            dN = (c2 * (1 - flattening)) + eccentricity * dA * (Math.Sin(lat) * Math.Sin(lat) * Math.Sin(lat))
-            Dim dD As Double = (1 - flattening) * (p - eccentricity * dA * (Math.Cos(lat) * Math.Cos(lat) * Math.Cos(lat)))
+            dN = (c2 * (1 - flattening)) + eccentricitySquared * dA * (Math.Sin(lat) * Math.Sin(lat) * Math.Sin(lat))
+            Dim dD As Double = (1 - flattening) * (p - eccentricitySquared * dA * (Math.Cos(lat) * Math.Cos(lat) * Math.Cos(lat)))
             ' Atan keeps the refined latitude within ±90°. It replaces dLatRads and then feeds the
             ' height, which overwrites dHeight, so the input height is gone after the call.
             dLatRads = Math.Atan(dN / dD)
 
             'compute ellipsoid height
-            Me.dHeight = p * Math.Cos(dLatRads) + (c2 * Math.Sin(dLatRads)) - (dA * (Math.Sqrt(1 - (eccentricity * Math.Sin(dLatRads) * Math.Sin(dLatRads)))))
+            Me.dHeight = p * Math.Cos(dLatRads) + (c2 * Math.Sin(dLatRads)) - (dA * (Math.Sqrt(1 - (eccentricitySquared * Math.Sin(dLatRads) * Math.Sin(dLatRads)))))
             Me.transHeight = Me.dHeight
 
         Catch ex As Exception
@@ -395,9 +389,6 @@ Public Class Geodetics
     ''' does not come from dA or dOneOnF.
     ''' </summary>
     Public Function getTransformValueString1() As String
-        'initialise spheroidal constants
-        Dim a As Double = 6378137               'semi-major axis for GRS80
-        Dim OOF As Double = 298.257223563       'one on flattening parameter
         Dim s As String         'return value
 
         If (ceeMain.spheroidIsWGS84()) Then
@@ -538,7 +529,7 @@ Public Class Geodetics
     End Get
     End Property
 
-    Public Property LatitideRadians() As Double
+    Public Property LatitudeRadians() As Double
         Get
             Return dLatRads
         End Get

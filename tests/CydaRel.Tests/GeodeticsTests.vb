@@ -17,7 +17,7 @@ Public Class GeodeticsTests
     Public Sub AnEastLongitudeGivenBelowZeroKeepsItsMeridian()
         Dim g As Geodetics = Utm56()
         g.IsEast = True
-        g.LatitideRadians = Radians(-27.5)
+        g.LatitudeRadians = Radians(-27.5)
         g.LongitudeRadians = Radians(-206.5)
         g.CalculateGrid()
         Dim expected As Geodetics = Utm56()
@@ -31,7 +31,7 @@ Public Class GeodeticsTests
     Public Sub DegreesAndMinutesAreWholePartsOfTheAngle()
         Dim g As Geodetics = Utm56()
         g.LongitudeRadians = Radians(153 + 0.0001 / 3600)
-        g.LatitideRadians = Radians(-(27 + 0.0001 / 3600))
+        g.LatitudeRadians = Radians(-(27 + 0.0001 / 3600))
         g.RadiansToLongitude()
         g.RadiansToLatitude()
         Assert.Equal(Tuple.Create(153, 0, 0.0001), Tuple.Create(g.LongitudeDegrees, g.LongitudeMinutes, g.LongitudeSeconds))
