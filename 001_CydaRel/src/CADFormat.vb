@@ -337,11 +337,11 @@ Public Class CADFormat
     ' separated by a space.
     Dim outputline As String = "POS 0 "
     Dim values As New ArrayList
-    Dim antlat, antlon, antheight As Double
+    Dim latDeg, latMin, latSec As Double
     Dim slatsign, slonsign As Integer
     slatsign = 1
     slonsign = 1
-    Dim antmood, antvood, antuood As Double
+    Dim lonDeg, lonMin, lonSec As Double
     Try
 
       values = removeBlankValues(Split(posline, " "))
@@ -356,38 +356,38 @@ Public Class CADFormat
         slonsign = -1
       End If
 
-      antlat = CDbl(values(5))
-      antlon = CDbl(values(6))
-      antheight = CDbl(values(7))
+      latDeg = CDbl(values(5))
+      latMin = CDbl(values(6))
+      latSec = CDbl(values(7))
 
-      If antlat = 0 Then
-        If antlon = 0 Then
-          antheight *= slatsign
+      If latDeg = 0 Then
+        If latMin = 0 Then
+          latSec *= slatsign
         Else
-          antlon *= slatsign
+          latMin *= slatsign
         End If
       Else
-        antlat *= slatsign
+        latDeg *= slatsign
       End If
 
-      'gets mood, vood, uood coordinates
-      antmood = CDbl(values(10))
-      antvood = CDbl(values(11))
-      antuood = CDbl(values(12))
+      'gets the longitude degrees, minutes and seconds
+      lonDeg = CDbl(values(10))
+      lonMin = CDbl(values(11))
+      lonSec = CDbl(values(12))
 
-      If antmood = 0 Then
-        If antvood = 0 Then
-          antuood *= slonsign
+      If lonDeg = 0 Then
+        If lonMin = 0 Then
+          lonSec *= slonsign
         Else
-          antvood *= slonsign
+          lonMin *= slonsign
         End If
       Else
-        antmood *= slonsign
+        lonDeg *= slonsign
       End If
 
       '---------------------------------------------------------
       ' The signed degrees, minutes and seconds of both axes go through the geodetics object.
-      geodetics.CalculateGrid(antlat, antlon, antheight, antmood, antvood, antuood)
+      geodetics.CalculateGrid(latDeg, latMin, latSec, lonDeg, lonMin, lonSec)
 
       'write out line
       outputline &= Globals.formatter(Globals.getSecondsFromMidnight(CStr(values(2))), 5, 2) & vbTab

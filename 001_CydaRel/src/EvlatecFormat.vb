@@ -244,9 +244,9 @@ Public Class EvlatecFormat
         Dim eventindex As Integer
         Dim deltaX, deltaY As Double
         Dim offsetX, offsetY As Double
-        Dim manevert As String
+        Dim manEvent As String
         Dim numintervals As Integer
-        Dim isManEvent As Boolean
+        Dim isDateChange As Boolean
         Dim deltatime As Double
         Dim beginDepth As Double
         Dim dateStr As String
@@ -260,17 +260,17 @@ Public Class EvlatecFormat
         Dim currLine As String
         Dim startSec As Double
         Dim sepIndex As Integer
-        Dim earthA As Double
+        Dim offsetDepth2 As Double
         Try
-            manevert = ""
+            manEvent = ""
             numintervals = 0
-            isManEvent = False
+            isDateChange = False
             intervals = 2
 
             ' An empty block returns "", which processData still adds to the output as a blank
             ' line.
             If inblock.Count < 1 Then
-                Return manevert
+                Return manEvent
             End If
 
             'look for previous long even events
@@ -298,10 +298,10 @@ Public Class EvlatecFormat
 
             deltaX = endX - beginX
             deltaY = endY - beginY
-            Dim prevEarthtime() As String = Split(beginArray(6), ":")
-            startHr = prevEarthtime(0)
-            startMin = prevEarthtime(1)
-            startSec = prevEarthtime(2)
+            Dim beginTime() As String = Split(beginArray(6), ":")
+            startHr = beginTime(0)
+            startMin = beginTime(1)
+            startSec = beginTime(2)
             If numintervals > 0 Then
                 ' calculate the mark interval in mins and secs
                 offsetX = deltaX / numintervals
@@ -310,7 +310,7 @@ Public Class EvlatecFormat
                 ' as crossing midnight.
                 If endArray(5) <> beginArray(5) Or endArray(4) <> beginArray(4) Or endArray(3) <> beginArray(3) Then
                     ' the event crosses a date change
-                    isManEvent = True
+                    isDateChange = True
                 End If
                 ' The whole block is treated as spanning 2 seconds. In the example above, 2 /
                 ' 3 * 2 = 1.33 seconds is added to the first fix's time.
@@ -330,15 +330,15 @@ Public Class EvlatecFormat
             ' Across midnight the first fix is taken as 23:59:59. A deltatime of 0.5 gives
             ' "23:59:59.5" on the begin date. A deltatime of 1.33 gives "00:00:00.33" on the
             ' end date.
-            If isManEvent = True Then
+            If isDateChange = True Then
                 If deltatime >= 1 Then
                     deltatime = deltatime - 1
                     dateStr = endArray(3) & " " & endArray(4) & " " & endArray(5)
-                    manevert = "00:00:0" & Math.Round(deltatime, 2)
+                    manEvent = "00:00:0" & Math.Round(deltatime, 2)
                 Else
                     dateStr = beginArray(3) & " " & beginArray(4) & " " & beginArray(5)
                     deltatime = deltatime + 9
-                    manevert = "23:59:5" & Math.Round(deltatime, 2)
+                    manEvent = "23:59:5" & Math.Round(deltatime, 2)
                 End If
             Else
                 dateStr = beginArray(3) & " " & beginArray(4) & " " & beginArray(5)
@@ -354,21 +354,21 @@ Public Class EvlatecFormat
                         startHr = startHr + 1
                     End If
                 End If
-                ' manevert is still "" here, so only the leading zero is added. For example,
+                ' manEvent is still "" here, so only the leading zero is added. For example,
                 ' 9, 5 and 3.25 become "09:05:03.25".
                 If startHr < 10 Then
-                    manevert = "0"
+                    manEvent = "0"
                 End If
-                manevert = manevert & startHr & ":"
+                manEvent = manEvent & startHr & ":"
 
                 If startMin < 10 Then
-                    manevert = manevert & "0"
+                    manEvent = manEvent & "0"
                 End If
-                manevert = manevert & startMin & ":"
+                manEvent = manEvent & startMin & ":"
                 If startSec < 10 Then
-                    manevert = manevert & "0"
+                    manEvent = manEvent & "0"
                 End If
-                manevert = manevert & Math.Round(startSec, 2)
+                manEvent = manEvent & Math.Round(startSec, 2)
 
             End If
             ' begin calculate depth for begin event
@@ -384,7 +384,7 @@ Public Class EvlatecFormat
             diffDepth = Math.Round(diffDepth, 2)
             offsetDepth = beginDepth + diffDepth
 
-            ' A second depth is interpolated only for "(HF + LF)". Otherwise earthA stays 0
+            ' A second depth is interpolated only for "(HF + LF)". Otherwise offsetDepth2 stays 0
             ' and buildManualEventLine leaves it out.
             If inFDetails.echosounders = "(HF + LF)" Then
                 beginDepth2 = (beginArray(sepIndex + 1))
@@ -392,11 +392,11 @@ Public Class EvlatecFormat
                 deltaDepth = endDepth - beginDepth2
                 diffDepth2 = deltaDepth / numintervals * eventindex
                 diffDepth2 = Math.Round(diffDepth2, 2)
-                earthA = beginDepth2 + diffDepth2
+                offsetDepth2 = beginDepth2 + diffDepth2
 
             End If
-            manevert = buildManualEventLine(manevert, dateStr, startYStr, stopYStr, offsetDepth, earthA)
-            Return manevert
+            manEvent = buildManualEventLine(manEvent, dateStr, startYStr, stopYStr, offsetDepth, offsetDepth2)
+            Return manEvent
         Catch ex As Exception
             MsgBox("Error processing manual event data.", MsgBoxStyle.Exclamation)
             Log.logError(ex, "EvlatecFormat.processEventBlock()")
@@ -974,9 +974,9 @@ Public Class EvlatecFormat
     ''' </summary>
     Protected Function convertDate(ByVal indate As String, ByVal isHeader As Boolean) As String
         Dim dateArray As New ArrayList
-        Dim fileFecha As String
+        Dim fileCentury As String
         Dim strDate As String
-        Dim header() As String = {"Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec"}
+        Dim months() As String = {"Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec"}
         Dim intMonth As Integer
         Dim intDay As Integer
         Dim str As String
@@ -985,7 +985,7 @@ Public Class EvlatecFormat
         Try
 
             dateArray = removeBlankValues(Split(inFDetails.filedate, str))
-            fileFecha = CStr(dateArray(2)).Substring(0, 2)
+            fileCentury = CStr(dateArray(2)).Substring(0, 2)
 
             dateArray.Clear()
             dateArray = removeBlankValues(Split(indate, str))
@@ -994,13 +994,13 @@ Public Class EvlatecFormat
             intDay = CInt(dateArray(0))
 
             ' intMonth must be 1-12, or the lookup throws.
-            dateArray(1) = header(intMonth - 1)
+            dateArray(1) = months(intMonth - 1)
 
             If isHeader Then
                 strDate = dateArray.Item(0) & " " & dateArray.Item(1) & " " & dateArray.Item(2)
             Else
 
-                strDate = intDay & " " & dateArray.Item(1) & " " & fileFecha & dateArray.Item(2)
+                strDate = intDay & " " & dateArray.Item(1) & " " & fileCentury & dateArray.Item(2)
             End If
             Return strDate
 
