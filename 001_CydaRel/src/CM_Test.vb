@@ -16,7 +16,6 @@ Public Class CM_Test
     Private Sub btnCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalc.Click
         Dim lon As Longitude
         Dim zon As ZoneDetails
-        Dim util As FileUtils
 
         ' Empty or non-numeric boxes are reported instead of converted. txtDegs and txtZoneWidth
         ' start empty.
@@ -27,7 +26,7 @@ Public Class CM_Test
             ' Only an exact "E" counts as east; anything else, including "e", is west.
             lon.isEast = (cmbLon.Text = "E")
 
-            zon = util.calculateCM(lon, CInt(txtZoneWidth.Text))
+            zon = FileUtils.calculateCM(lon, CInt(txtZoneWidth.Text))
             lblCM.Text = zon.centralmeridian
             lblZone.Text = zon.zoneno
         Catch ex As InvalidCastException

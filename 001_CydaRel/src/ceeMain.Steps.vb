@@ -120,7 +120,7 @@ Partial Public Class ceeMain
             ' The central meridian and zone number are only recalculated when the zone width is a
             ' number.
             If Trim(txtZoneWidth.Text) <> "" And IsNumeric(txtZoneWidth.Text) Then
-                Dim zone As ZoneDetails = processUtils.calculateCM(lon, CInt(txtZoneWidth.Text))
+                Dim zone As ZoneDetails = FileUtils.calculateCM(lon, CInt(txtZoneWidth.Text))
                 txtCM.Text = zone.centralmeridian
                 txtLon0.Text = zone.centralmeridian
                 txtZoneNo.Text = zone.zoneno
