@@ -295,7 +295,7 @@ Partial Public Class ceeMain
                 Case 2
                     sPath = txtDirectoryStep2.Text
                     fdd.Description = "Please select the folder where .cee files are located"
-                Case 4
+                Case FileDirectories.TypeOfDirectory.OutputDirectory
                     sPath = txtOutputDir.Text
                     fdd.Description = "Please select an output folder for the processed files"
             End Select
